@@ -675,6 +675,7 @@ Module basBenry
         ' All settings files of this module live in one folder, \Galratec\solriZo under the
         ' AppData path.
         strP = pGetPath2AppData() & "\Galratec\" & mSETTING_BENRY
+        System.IO.Directory.CreateDirectory(strP)
         Return strP
     End Function
     ''' <summary>
