@@ -1172,9 +1172,9 @@ Public Class aldafenRibbonBenry
                         ' step sets the cell for the next paste, and each shape moves that cell
                         ' two columns right and one row down.
                         objShMe.Paste()
-                        objShMe.Cells(intR, intColMin).select()
                         intColMin = intColMin + 2
                         intR = intR + 1
+                        objShMe.Cells(intR, intColMin).select()
                     Next
                 End If
 
