@@ -23,6 +23,7 @@ Public Class frmSheetPrint
         pGetSaveFormSetting(eGetSave.eGet, Me, False, False, True, False, False, False, False, False)
 
         lblMessage.Visible = False
+        lstSheet.ContextMenuStrip = objMenu     '右クリックメニュー(全て選択/全て解除)
 
         Dim objBook As Excel.Workbook = Globals.ThisAddIn.Application.ActiveWorkbook
         Dim objSheet As Excel.Worksheet = Nothing
