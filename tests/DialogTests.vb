@@ -1,6 +1,6 @@
 Imports System.Reflection
-Imports System.Text.RegularExpressions
 Imports Excel = Microsoft.Office.Interop.Excel
+Imports solriZo.basBenry
 
 ''' <summary>
 ''' The dialogs, opened from the ribbon that ThisAddIn creates and worked through their own
@@ -10,7 +10,7 @@ Public Class DialogTests
     Inherits AddInTest
 
     Private Const FONT As String = "&""ＭＳ Ｐゴシック,標準"""
-    Private Const NON As String = basBenry.pMSG_NON
+    Private Const NON As String = pMSG_NON
     Private mRibbon As aldafenRibbonBenry
 
     Private Sub Start()
@@ -65,14 +65,15 @@ Public Class DialogTests
         Start()
         Dim strTemplate As String = MakeBook("template.xlsx", {"図形"})
         Dim strShown As String() = Nothing
-        Ui.Answer(Ui.OnForm(Of frmSetting)(Sub(f)
-                                                  strShown = {f.txtComp.Text, f.txtUser.Text, f.txtFooter.Text, f.txtColW.Text, f.txtRowH.Text,
-                                                              f.txtFontSize.Text, f.txtFontName.Text, f.txtFontBold.Text, f.txtFileTemplate.Text}
-                                                  f.txtComp.Text = "Acme"
-                                                  f.txtColW.Text = "12"
-                                                  f.txtFileTemplate.Text = strTemplate
-                                                  f.cmdOK.PerformClick()
-                                              End Sub))
+        Ui.Answer(Ui.OnForm(Of frmSetting)(
+            Sub(f)
+                strShown = {f.txtComp.Text, f.txtUser.Text, f.txtFooter.Text, f.txtColW.Text, f.txtRowH.Text,
+                            f.txtFontSize.Text, f.txtFontName.Text, f.txtFontBold.Text, f.txtFileTemplate.Text}
+                f.txtComp.Text = "Acme"
+                f.txtColW.Text = "12"
+                f.txtFileTemplate.Text = strTemplate
+                f.cmdOK.PerformClick()
+            End Sub))
         mRibbon.mnuSetting.PerformClick()
 
         Assert.That(strShown, [Is].EqualTo({"Galratec", "山田", "sig", "8.5", "3", "10", "ＭＳ Ｐゴシック", "標準", ""}))
@@ -87,24 +88,26 @@ Public Class DialogTests
     Public Sub SettingsChecksRunInOrderAndAFailureSavesNothing()
         Start()
         Dim bytSaved As Byte() = File.ReadAllBytes(Path.Combine(SettingsFolder, "solriZo_Setting.ini"))
-        Ui.Answer(Ui.OnForm(Of frmSetting)(Sub(f)
-                                                  Dim Check = Sub(box As TextBox, strBad As String, strGood As String)
-                                                                  box.Text = strBad
-                                                                  f.cmdOK.PerformClick()
-                                                                  box.Text = strGood
-                                                              End Sub
-                                                  Check(f.txtComp, " ", "Acme")
-                                                  Check(f.txtUser, "", "山田")
-                                                  Check(f.txtFooter, "", "sig")
-                                                  Check(f.txtColW, "2.9", "100")
-                                                  Check(f.txtColW, "100", "3")
-                                                  Check(f.txtRowH, "9.5", "2")
-                                                  Check(f.txtRowH, "1", "9")
-                                                  Check(f.txtFontSize, "7", "99")
-                                                  Check(f.txtFontSize, "100", "8")
-                                                  Check(f.txtFileTemplate, Path.Combine(TestEnvironment.Home, "none.xlsx"), "")
-                                                  f.cmdCancel.PerformClick()
-                                              End Sub), Ui.OK, Ui.OK, Ui.OK, Ui.OK, Ui.OK, Ui.OK, Ui.OK, Ui.OK, Ui.OK, Ui.OK)
+        Ui.Answer(Ui.OnForm(Of frmSetting)(
+            Sub(f)
+                Dim Check = Sub(box As TextBox, strBad As String, strGood As String)
+                                box.Text = strBad
+                                f.cmdOK.PerformClick()
+                                box.Text = strGood
+                            End Sub
+                Check(f.txtComp, " ", "Acme")
+                Check(f.txtUser, "", "山田")
+                Check(f.txtFooter, "", "sig")
+                Check(f.txtColW, "2.9", "100")
+                Check(f.txtColW, "100", "3")
+                Check(f.txtRowH, "9.5", "2")
+                Check(f.txtRowH, "1", "9")
+                Check(f.txtFontSize, "7", "99")
+                Check(f.txtFontSize, "100", "8")
+                Check(f.txtFileTemplate, Path.Combine(TestEnvironment.Home, "none.xlsx"), "")
+                f.cmdCancel.PerformClick()
+            End Sub))
+        Ui.Answer(Enumerable.Repeat(Ui.OK, 10).ToArray())
         mRibbon.mnuSetting.PerformClick()
 
         Assert.That(Ui.Messages, [Is].EqualTo({"会社名が未設定です.", "ユーザー名が未設定です.", "フッター(左)が未設定です.",
@@ -114,26 +117,32 @@ Public Class DialogTests
         Assert.That(basBenry.piSt.strCompanyName, [Is].EqualTo("Galratec"))
     End Sub
 
+    ''' <summary>Picks DejaVu Serif with this style and size in Mono's font dialog, then OK.</summary>
+    Private Shared Function PickFont(ByVal strStyle As String, ByVal strSize As String) As Action(Of Form)
+        Return Sub(d)
+                   Dim lists As List(Of ListBox) = d.Controls.OfType(Of ListBox)().ToList()
+                   lists.First(Function(l) l.Items.Contains("DejaVu Serif")).SelectedItem = "DejaVu Serif"
+                   lists.First(Function(l) l.Items.Contains("Bold")).SelectedItem = strStyle
+                   lists.First(Function(l) l.Items.Contains("12")).SelectedItem = strSize
+                   d.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
+               End Sub
+    End Function
+
+    ''' <summary>Notes the file type in Mono's open-file dialog, types the file's path and opens it.</summary>
+    Private Shared Function OpenFile(ByVal strFile As String, ByVal strGot As List(Of String)) As Action(Of Form)
+        Return Sub(d)
+                   Dim boxes As List(Of ComboBox) = d.Controls.OfType(Of ComboBox)().Where(Function(c) c.GetType() Is GetType(ComboBox)).ToList()
+                   strGot.Add(boxes.First(Function(c) c.Text.StartsWith("*.")).Text)
+                   boxes.First(Function(c) Not c.Text.StartsWith("*.")).Text = strFile
+                   d.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open").PerformClick()
+               End Sub
+    End Function
+
     <Test>
     Public Sub SettingsFontDialogAndTemplateBrowse()
         Start()
         Dim strTemplate As String = MakeBook("template.xlsx", {"図形"})
         Dim strGot As New List(Of String)
-        Dim PickFont = Function(strStyle As String, strSize As String) As Action(Of Form)
-                           Return Sub(d)
-                                      Dim lists = d.Controls.OfType(Of ListBox)().ToList()
-                                      lists.First(Function(l) l.Items.Contains("DejaVu Serif")).SelectedItem = "DejaVu Serif"
-                                      lists.First(Function(l) l.Items.Contains("Bold")).SelectedItem = strStyle
-                                      lists.First(Function(l) l.Items.Contains("12")).SelectedItem = strSize
-                                      d.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
-                                  End Sub
-                       End Function
-        Dim OpenFile = Sub(d As Form)
-                           Dim boxes = d.Controls.OfType(Of ComboBox)().Where(Function(c) c.GetType() Is GetType(ComboBox)).ToList()
-                           strGot.Add(boxes.First(Function(c) c.Text.StartsWith("*.")).Text)
-                           boxes.First(Function(c) Not c.Text.StartsWith("*.")).Text = strTemplate
-                           d.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open").PerformClick()
-                       End Sub
         ' Each session has its own font dialog: Ui tells dialogs apart by their form, which a
         ' FontDialog shown twice reuses.
         Dim Session = Sub(f As frmSetting)
@@ -143,7 +152,7 @@ Public Class DialogTests
                           strGot.Add(f.txtFileTemplate.Text)
                           f.cmdCancel.PerformClick()
                       End Sub
-        Ui.Answer(Ui.OnForm(Of frmSetting)(Session), PickFont("Bold", "12"), OpenFile,
+        Ui.Answer(Ui.OnForm(Of frmSetting)(Session), PickFont("Bold", "12"), OpenFile(strTemplate, strGot),
                   Ui.OnForm(Of frmSetting)(Session), PickFont("Regular", "9"), Ui.Reply(DialogResult.Cancel))
         mRibbon.mnuSetting.PerformClick()
         basBenry.pGetSaveSettingTemplateFile(basComm.eGetSave.eSave, strTemplate)
@@ -159,19 +168,21 @@ Public Class DialogTests
         Dim strText As String = Path.Combine(TestEnvironment.Home, "notes.txt")
         File.WriteAllText(strText, "x")
         Dim strGot As New List(Of String)
-        Ui.Answer(Ui.OnForm(Of frmSetting)(Sub(f)
-                                                  Drop(f.txtFileTemplate, strTemplate)
-                                                  strGot.Add(f.txtFileTemplate.Text)
-                                                  Drop(f.txtFileTemplate, TestEnvironment.Home)
-                                                  Drop(f.txtFileTemplate, strTemplate, strText)
-                                                  Drop(f.txtFileTemplate, strText)
-                                                  strGot.Add(f.txtFileTemplate.Text)
-                                                  Raise(f.lblFileTemplate, "DoubleClick", EventArgs.Empty)
-                                                  f.txtFileTemplate.Text = Path.Combine(TestEnvironment.Home, "gone.xlsx")
-                                                  Raise(f.lblFileTemplate, "DoubleClick", EventArgs.Empty)
-                                                  f.cmdFolderSetting.PerformClick()
-                                                  f.cmdCancel.PerformClick()
-                                              End Sub), Ui.OK, Ui.OK, Ui.OK, Ui.OK)
+        Ui.Answer(Ui.OnForm(Of frmSetting)(
+            Sub(f)
+                Drop(f.txtFileTemplate, strTemplate)
+                strGot.Add(f.txtFileTemplate.Text)
+                Drop(f.txtFileTemplate, TestEnvironment.Home)
+                Drop(f.txtFileTemplate, strTemplate, strText)
+                Drop(f.txtFileTemplate, strText)
+                strGot.Add(f.txtFileTemplate.Text)
+                Raise(f.lblFileTemplate, "DoubleClick", EventArgs.Empty)
+                f.txtFileTemplate.Text = Path.Combine(TestEnvironment.Home, "gone.xlsx")
+                Raise(f.lblFileTemplate, "DoubleClick", EventArgs.Empty)
+                f.cmdFolderSetting.PerformClick()
+                f.cmdCancel.PerformClick()
+            End Sub))
+        Ui.Answer(Enumerable.Repeat(Ui.OK, 4).ToArray())
         mRibbon.mnuSetting.PerformClick()
 
         Assert.That(strGot, [Is].EqualTo({strTemplate, strTemplate}))
@@ -185,11 +196,12 @@ Public Class DialogTests
     Public Sub SheetListSelectsTheChosenSheet()
         Start()
         Dim strItems As String() = Nothing
-        Ui.Answer(Ui.OnForm(Of frmSheetList)(Sub(f)
-                                                    strItems = f.lstSheet.Items.Cast(Of String)().ToArray()
-                                                    f.lstSheet.SelectedIndex = 2
-                                                    f.cmdSelectSheet.PerformClick()
-                                                End Sub))
+        Ui.Answer(Ui.OnForm(Of frmSheetList)(
+            Sub(f)
+                strItems = f.lstSheet.Items.Cast(Of String)().ToArray()
+                f.lstSheet.SelectedIndex = 2
+                f.cmdSelectSheet.PerformClick()
+            End Sub))
         mRibbon.mnuSheetListselect.PerformClick()
 
         Assert.That(strItems, [Is].EqualTo({"Sheet1", "Sheet2", "Sheet3"}))
@@ -201,15 +213,16 @@ Public Class DialogTests
         Start()
         Sheet("Sheet3").Activate()
         Dim bolOpen As Boolean
-        Ui.Answer(Ui.OnForm(Of frmSheetList)(Sub(f)
-                                                    f.lstSheet.Items(1) = "消えたシート"
-                                                    f.lstSheet.SelectedIndex = 1
-                                                    f.cmdSelectSheet.PerformClick()
-                                                    Raise(f.lstSheet, "DoubleClick", EventArgs.Empty)
-                                                    bolOpen = f.Visible
-                                                    f.lstSheet.SelectedIndex = 0
-                                                    Raise(f.lstSheet, "DoubleClick", EventArgs.Empty)
-                                                End Sub))
+        Ui.Answer(Ui.OnForm(Of frmSheetList)(
+            Sub(f)
+                f.lstSheet.Items(1) = "消えたシート"
+                f.lstSheet.SelectedIndex = 1
+                f.cmdSelectSheet.PerformClick()
+                Raise(f.lstSheet, "DoubleClick", EventArgs.Empty)
+                bolOpen = f.Visible
+                f.lstSheet.SelectedIndex = 0
+                Raise(f.lstSheet, "DoubleClick", EventArgs.Empty)
+            End Sub))
         mRibbon.mnuSheetListselect.PerformClick()
 
         Assert.That(bolOpen, [Is].True)
@@ -252,13 +265,14 @@ Public Class DialogTests
     Public Sub SheetPrintPrintsEachCheckedSheetOnItsOwn()
         Start()
         Dim strItems As String() = Nothing
-        Ui.Answer(Ui.OnForm(Of frmSheetPrint)(Sub(f)
-                                                     strItems = f.lstSheet.Items.Cast(Of String)().ToArray()
-                                                     f.lstSheet.SetItemChecked(0, True)
-                                                     f.lstSheet.SetItemChecked(2, True)
-                                                     f.cmdPrint1Sheet.PerformClick()
-                                                     f.cmdClose.PerformClick()
-                                                 End Sub))
+        Ui.Answer(Ui.OnForm(Of frmSheetPrint)(
+            Sub(f)
+                strItems = f.lstSheet.Items.Cast(Of String)().ToArray()
+                f.lstSheet.SetItemChecked(0, True)
+                f.lstSheet.SetItemChecked(2, True)
+                f.cmdPrint1Sheet.PerformClick()
+                f.cmdClose.PerformClick()
+            End Sub))
         mRibbon.mnuSheetPrint.PerformClick()
 
         Assert.That(strItems, [Is].EqualTo({"Sheet1", "Sheet2", "Sheet3"}))
@@ -269,24 +283,25 @@ Public Class DialogTests
     Public Sub SheetPrintSelectAllNoneAndPrintTogether()
         Start()
         Dim intChecked As New List(Of Integer)
-        Ui.Answer(Ui.OnForm(Of frmSheetPrint)(Sub(f)
-                                                     f.cmdPrint1Sheet.PerformClick()
-                                                     f.cmdPrintSelectAll.PerformClick()
-                                                     f.cmdSelectAll.PerformClick()
-                                                     intChecked.Add(f.lstSheet.CheckedItems.Count)
-                                                     f.cmdUnSelectAll.PerformClick()
-                                                     intChecked.Add(f.lstSheet.CheckedItems.Count)
-                                                     Dim objMenu As ToolStripItemCollection = f.lstSheet.ContextMenuStrip.Items
-                                                     objMenu.OfType(Of ToolStripMenuItem)().First(Function(m) m.Text = "全て選択").PerformClick()
-                                                     intChecked.Add(f.lstSheet.CheckedItems.Count)
-                                                     objMenu.OfType(Of ToolStripMenuItem)().First(Function(m) m.Text = "全て解除").PerformClick()
-                                                     intChecked.Add(f.lstSheet.CheckedItems.Count)
-                                                     f.lstSheet.SetItemChecked(1, True)
-                                                     f.cmdPrintSelectAll.PerformClick()
-                                                     f.lstSheet.SetItemChecked(2, True)
-                                                     f.cmdPrintSelectAll.PerformClick()
-                                                     f.cmdClose.PerformClick()
-                                                 End Sub))
+        Ui.Answer(Ui.OnForm(Of frmSheetPrint)(
+            Sub(f)
+                f.cmdPrint1Sheet.PerformClick()
+                f.cmdPrintSelectAll.PerformClick()
+                f.cmdSelectAll.PerformClick()
+                intChecked.Add(f.lstSheet.CheckedItems.Count)
+                f.cmdUnSelectAll.PerformClick()
+                intChecked.Add(f.lstSheet.CheckedItems.Count)
+                Dim objMenu As ToolStripItemCollection = f.lstSheet.ContextMenuStrip.Items
+                objMenu.OfType(Of ToolStripMenuItem)().First(Function(m) m.Text = "全て選択").PerformClick()
+                intChecked.Add(f.lstSheet.CheckedItems.Count)
+                objMenu.OfType(Of ToolStripMenuItem)().First(Function(m) m.Text = "全て解除").PerformClick()
+                intChecked.Add(f.lstSheet.CheckedItems.Count)
+                f.lstSheet.SetItemChecked(1, True)
+                f.cmdPrintSelectAll.PerformClick()
+                f.lstSheet.SetItemChecked(2, True)
+                f.cmdPrintSelectAll.PerformClick()
+                f.cmdClose.PerformClick()
+            End Sub))
         mRibbon.mnuSheetPrint.PerformClick()
 
         Assert.That(intChecked, [Is].EqualTo({3, 0, 3, 0}))
@@ -316,20 +331,21 @@ Public Class DialogTests
         SaveSettings("Galratec", "山田", "sig")
         basBenry.pGetSaveSettingLayout(basComm.eGetSave.eSave, New basBenry.pinfSettingLayout With {
             .sgnHeader = 0.6, .sgnTop = 1.5, .sgnUnder = 1.2, .sgnFooter = 0.4, .sgnLeft = 0.7, .sgnRight = 0.9, .bolPaperA4 = False,
-            .strTopL = basBenry.pMSG_COMPANY_NAME, .strTopC = "", .strTopR = basBenry.pMSG_SHEET_NAME, .strLowL = "", .strLowC = basBenry.pMSG_PAGENO,
-            .strLowR = basBenry.pMSG_USER_NAME, .strPageFormat = "?", .intLogoPar = 50})
+            .strTopL = pMSG_COMPANY_NAME, .strTopC = "", .strTopR = pMSG_SHEET_NAME, .strLowL = "", .strLowC = pMSG_PAGENO,
+            .strLowR = pMSG_USER_NAME, .strPageFormat = "?", .intLogoPar = 50})
         mRibbon = LoadAddIn(MakeBook("book.xlsx", {"Sheet1"}, {"Sheet2"}))
         Dim strShown As String = ""
-        Ui.Answer(Ui.OnForm(Of frmLayout)(Sub(f)
-                                                 strShown = Shown(f)
-                                                 f.cmdMarginCurr.PerformClick()
-                                                 f.cmdSetStringCurr.PerformClick()
-                                                 f.cmdClose.PerformClick()
-                                             End Sub))
+        Ui.Answer(Ui.OnForm(Of frmLayout)(
+            Sub(f)
+                strShown = Shown(f)
+                f.cmdMarginCurr.PerformClick()
+                f.cmdSetStringCurr.PerformClick()
+                f.cmdClose.PerformClick()
+            End Sub))
         mRibbon.mnuPrintSetting.PerformClick()
 
-        Assert.That(strShown, [Is].EqualTo("0.6|1.5|1.2|0.4|0.7|0.9|False|" & basBenry.pMSG_COMPANY_NAME & "|" & NON & "|" & basBenry.pMSG_SHEET_NAME &
-                                           "|" & NON & "|" & basBenry.pMSG_PAGENO & "|" & basBenry.pMSG_USER_NAME & "|?|050"))
+        Assert.That(strShown, [Is].EqualTo("0.6|1.5|1.2|0.4|0.7|0.9|False|" & pMSG_COMPANY_NAME & "|" & NON & "|" & pMSG_SHEET_NAME &
+                                           "|" & NON & "|" & pMSG_PAGENO & "|" & pMSG_USER_NAME & "|?|050"))
         With Sheet("Sheet1").PageSetup
             Assert.That({.HeaderMargin, .TopMargin, .BottomMargin, .FooterMargin, .LeftMargin, .RightMargin},
                         [Is].EqualTo({0.6 * 28.8, 1.5 * 28.8, 1.2 * 28.8, 0.4 * 28.8, 0.7 * 28.8, 0.9 * 28.8}).Within(0.001))
@@ -338,8 +354,8 @@ Public Class DialogTests
         End With
         Assert.That(Sheet("Sheet2").PageSetup.TopMargin, [Is].EqualTo(54), "other sheets keep theirs")
         Assert.That(Sheet("Sheet2").PageSetup.LeftHeader, [Is].Empty)
-        Assert.That(Setting("frmLayout_History.ini"), [Is].EqualTo({String.Join(vbTab, basBenry.pMSG_COMPANY_NAME, NON, basBenry.pMSG_SHEET_NAME,
-                                                                                      NON, basBenry.pMSG_PAGENO, basBenry.pMSG_USER_NAME)}))
+        Assert.That(Setting("frmLayout_History.ini"), [Is].EqualTo({String.Join(vbTab, pMSG_COMPANY_NAME, NON, pMSG_SHEET_NAME,
+                                                                                      NON, pMSG_PAGENO, pMSG_USER_NAME)}))
     End Sub
 
     <Test>
@@ -347,33 +363,35 @@ Public Class DialogTests
         Start()
         Dim strShown As String = ""
         Dim intHistory As Integer
-        Ui.Answer(Ui.OnForm(Of frmLayout)(Sub(f)
-                                                 strShown = Shown(f)
-                                                 Dim boxes As TextBox() = {f.txtHeader, f.txtTop, f.txtUnder, f.txtFooter, f.txtRight, f.txtLeft}
-                                                 Dim strGood As String() = {"0.5", "3", "2", "0.4", "0.5", "0.6"}
-                                                 For Each strBad As String In {"0", "3.1"}
-                                                     For Each box As TextBox In boxes
-                                                         box.Text = strBad
-                                                     Next
-                                                     For intAt As Integer = 0 To 5
-                                                         f.cmdMarginAll.PerformClick()
-                                                         boxes(intAt).Text = strGood(intAt)
-                                                     Next
-                                                 Next
-                                                 f.txtHeader.Text = "3"
-                                                 f.cmdMarginAll.PerformClick()
-                                                 f.txtHeader.Text = "0.5"
-                                                 f.txtFooter.Text = "2"
-                                                 f.cmdMarginCurr.PerformClick()
-                                                 f.txtFooter.Text = "0.4"
-                                                 intHistory = f.lstHis.Items.Count
-                                                 f.cmdMarginAll.PerformClick()
-                                                 f.cmdPageCurr.PerformClick()
-                                                 f.chkPaperA4.Checked = False
-                                                 Sheet("Sheet2").Activate()
-                                                 f.cmdPageAll.PerformClick()
-                                                 f.cmdClose.PerformClick()
-                                             End Sub), Ui.OK, Ui.OK, Ui.OK, Ui.OK, Ui.OK, Ui.OK, Ui.OK, Ui.OK, Ui.OK, Ui.OK, Ui.OK, Ui.OK, Ui.OK, Ui.OK)
+        Ui.Answer(Ui.OnForm(Of frmLayout)(
+            Sub(f)
+                strShown = Shown(f)
+                Dim boxes As TextBox() = {f.txtHeader, f.txtTop, f.txtUnder, f.txtFooter, f.txtRight, f.txtLeft}
+                Dim strGood As String() = {"0.5", "3", "2", "0.4", "0.5", "0.6"}
+                For Each strBad As String In {"0", "3.1"}
+                    For Each box As TextBox In boxes
+                        box.Text = strBad
+                    Next
+                    For intAt As Integer = 0 To 5
+                        f.cmdMarginAll.PerformClick()
+                        boxes(intAt).Text = strGood(intAt)
+                    Next
+                Next
+                f.txtHeader.Text = "3"
+                f.cmdMarginAll.PerformClick()
+                f.txtHeader.Text = "0.5"
+                f.txtFooter.Text = "2"
+                f.cmdMarginCurr.PerformClick()
+                f.txtFooter.Text = "0.4"
+                intHistory = f.lstHis.Items.Count
+                f.cmdMarginAll.PerformClick()
+                f.cmdPageCurr.PerformClick()
+                f.chkPaperA4.Checked = False
+                Sheet("Sheet2").Activate()
+                f.cmdPageAll.PerformClick()
+                f.cmdClose.PerformClick()
+            End Sub))
+        Ui.Answer(Enumerable.Repeat(Ui.OK, 14).ToArray())
         mRibbon.mnuPrintSetting.PerformClick()
 
         Assert.That(strShown, [Is].EqualTo("0.8|2.0|1.5|0.5|0.5|0.5|True|" & String.Join("|", Enumerable.Repeat(NON, 6)) & "|? / ?|100"))
@@ -400,26 +418,28 @@ Public Class DialogTests
         Dim strLogo As String = Logo("logo.jpg")
         Dim strPng As String = Logo("logo.png")
         Dim strLogoText As New List(Of String)
-        Ui.Answer(Ui.OnForm(Of frmLayout)(Sub(f)
-                                                 Const PAGE As String = basBenry.pMSG_PAGENO, FILE As String = basBenry.pMSG_FILE_NAME, LOGO As String = basBenry.pMSG_COMPANY_LOGO
-                                                 For Each strSet As String() In {({PAGE, PAGE, NON, NON, NON, NON}), ({FILE, NON, FILE, NON, NON, NON}),
-                                                                                 ({NON, NON, NON, PAGE, NON, PAGE}), ({NON, NON, NON, NON, FILE, FILE}),
-                                                                                 ({NON, NON, LOGO, LOGO, NON, NON})}
-                                                     SetCombos(f, strSet)
-                                                     f.cmdSetStringCurr.PerformClick()
-                                                 Next
-                                                 SetCombos(f, PAGE, FILE, LOGO, PAGE, FILE, basBenry.pMSG_SIGNATURE)
-                                                 f.cmbPageFormat.Text = "?"
-                                                 f.txtFileLogo.Text = Path.Combine(TestEnvironment.Home, "gone.jpg")
-                                                 f.cmdSetStringAll.PerformClick()
-                                                 Drop(f.txtFileLogo, strPng)
-                                                 strLogoText.Add(f.txtFileLogo.Text)
-                                                 Drop(f.txtFileLogo, strLogo)
-                                                 strLogoText.Add(f.txtFileLogo.Text)
-                                                 Raise(f.lblFileTemplate, "Click", EventArgs.Empty)
-                                                 f.cmdSetStringAll.PerformClick()
-                                                 f.cmdClose.PerformClick()
-                                             End Sub), Ui.OK, Ui.OK, Ui.OK, Ui.OK, Ui.OK, Ui.OK, Ui.OK)
+        Ui.Answer(Ui.OnForm(Of frmLayout)(
+            Sub(f)
+                Const PAGE As String = pMSG_PAGENO, FILE As String = pMSG_FILE_NAME, LOGO As String = pMSG_COMPANY_LOGO
+                For Each strSet As String() In {({PAGE, PAGE, NON, NON, NON, NON}), ({FILE, NON, FILE, NON, NON, NON}),
+                                                ({NON, NON, NON, PAGE, NON, PAGE}), ({NON, NON, NON, NON, FILE, FILE}),
+                                                ({NON, NON, LOGO, LOGO, NON, NON})}
+                    SetCombos(f, strSet)
+                    f.cmdSetStringCurr.PerformClick()
+                Next
+                SetCombos(f, PAGE, FILE, LOGO, PAGE, FILE, pMSG_SIGNATURE)
+                f.cmbPageFormat.Text = "?"
+                f.txtFileLogo.Text = Path.Combine(TestEnvironment.Home, "gone.jpg")
+                f.cmdSetStringAll.PerformClick()
+                Drop(f.txtFileLogo, strPng)
+                strLogoText.Add(f.txtFileLogo.Text)
+                Drop(f.txtFileLogo, strLogo)
+                strLogoText.Add(f.txtFileLogo.Text)
+                Raise(f.lblFileTemplate, "Click", EventArgs.Empty)
+                f.cmdSetStringAll.PerformClick()
+                f.cmdClose.PerformClick()
+            End Sub))
+        Ui.Answer(Enumerable.Repeat(Ui.OK, 7).ToArray())
         mRibbon.mnuPrintSetting.PerformClick()
 
         Assert.That(Ui.Messages, [Is].EqualTo({"ヘッダーに[ 文字 : ページ番号 ]が複数設定されています.", "ヘッダーに[ 文字 : ファイル名 ]が複数設定されています.",
@@ -441,58 +461,60 @@ Public Class DialogTests
     Public Sub LayoutSaveButtonsHistoryAndLabels()
         Start()
         Dim strLogo As String = Logo("logo.jpg")
-        Dim strA As String() = {basBenry.pMSG_COMPANY_NAME, basBenry.pMSG_USER_NAME, basBenry.pMSG_SHEET_NAME,
-                                basBenry.pMSG_FILE_NAME, basBenry.pMSG_PAGENO, basBenry.pMSG_SIGNATURE}
-        Dim strB As String() = {NON, basBenry.pMSG_SHEET_NAME, NON, basBenry.pMSG_CREATE_DATE, NON, NON}
+        Dim strA As String() = {pMSG_COMPANY_NAME, pMSG_USER_NAME, pMSG_SHEET_NAME,
+                                pMSG_FILE_NAME, pMSG_PAGENO, pMSG_SIGNATURE}
+        Dim strB As String() = {NON, pMSG_SHEET_NAME, NON, pMSG_CREATE_DATE, NON, NON}
         Dim strGot As New List(Of String)
         Dim strFiles As New List(Of String)
         Dim Got = Sub(f As frmLayout) strGot.Add(String.Join("|", Combos(f).Select(Function(c) c.Text)))
-        Ui.Answer(Ui.OnForm(Of frmLayout)(Sub(f)
-                                                 SetCombos(f, strA)
-                                                 f.txtFileLogo.Text = strLogo
-                                                 f.cmdSaveString.PerformClick()
-                                                 strFiles.AddRange(Setting("solriZo_SettingPint.ini").Concat(Setting("solriZo_FileLogo.ini")))
-                                                 SetCombos(f, strB)
-                                                 f.txtTop.Text = "2.5"
-                                                 f.cmdSave.PerformClick()
-                                                 strFiles.AddRange(Setting("solriZo_SettingPint.ini"))
-                                                 f.cmdHisOpen.PerformClick()
-                                                 strGot.Add(f.panHis.Visible & "|" & f.lstHis.Items.Count)
-                                                 f.cmdHisClose.PerformClick()
-                                                 strGot.Add(f.panHis.Visible.ToString)
-                                                 f.cmdHisOpen.PerformClick()
-                                                 f.lstHis.SelectedItem = String.Join(vbTab, strA)
-                                                 Got(f)
-                                                 For Each lbl As Label In {f.lblTopL, f.lblTopC, f.lbLow}
-                                                     Raise(lbl, "DoubleClick", EventArgs.Empty)
-                                                 Next
-                                                 Got(f)
-                                                 f.cmdHisSet.PerformClick()
-                                                 Got(f)
-                                                 For Each lbl As Label In {f.lblTopR, f.lblLowL, f.lblLowC, f.lblLowR}
-                                                     Raise(lbl, "DoubleClick", EventArgs.Empty)
-                                                 Next
-                                                 Got(f)
-                                                 Raise(f.lblTop, "DoubleClick", EventArgs.Empty)
-                                                 Got(f)
-                                                 f.cmdHisDeleteOne.PerformClick()
-                                                 f.cmdHisDeleteOne.PerformClick()
-                                                 f.cmdClose.PerformClick()
-                                             End Sub), Ui.No, Ui.Yes,
-                  Ui.OnForm(Of frmLayout)(Sub(f)
-                                              f.cmdHisOpen.PerformClick()
-                                              strGot.Add(f.lstHis.Items.Count.ToString)
-                                              f.cmdHisDeleteAll.PerformClick()
-                                              strGot.Add(f.lstHis.Items.Count.ToString)
-                                              f.cmdHisDeleteAll.PerformClick()
-                                              strGot.Add(f.lstHis.Items.Count.ToString)
-                                              f.cmdClose.PerformClick()
-                                          End Sub), Ui.No, Ui.Yes)
+        Ui.Answer(Ui.OnForm(Of frmLayout)(
+            Sub(f)
+                SetCombos(f, strA)
+                f.txtFileLogo.Text = strLogo
+                f.cmdSaveString.PerformClick()
+                strFiles.AddRange(Setting("solriZo_SettingPint.ini").Concat(Setting("solriZo_FileLogo.ini")))
+                SetCombos(f, strB)
+                f.txtTop.Text = "2.5"
+                f.cmdSave.PerformClick()
+                strFiles.AddRange(Setting("solriZo_SettingPint.ini"))
+                f.cmdHisOpen.PerformClick()
+                strGot.Add(f.panHis.Visible & "|" & f.lstHis.Items.Count)
+                f.cmdHisClose.PerformClick()
+                strGot.Add(f.panHis.Visible.ToString)
+                f.cmdHisOpen.PerformClick()
+                f.lstHis.SelectedItem = String.Join(vbTab, strA)
+                Got(f)
+                For Each lbl As Label In {f.lblTopL, f.lblTopC, f.lbLow}
+                    Raise(lbl, "DoubleClick", EventArgs.Empty)
+                Next
+                Got(f)
+                f.cmdHisSet.PerformClick()
+                Got(f)
+                For Each lbl As Label In {f.lblTopR, f.lblLowL, f.lblLowC, f.lblLowR}
+                    Raise(lbl, "DoubleClick", EventArgs.Empty)
+                Next
+                Got(f)
+                Raise(f.lblTop, "DoubleClick", EventArgs.Empty)
+                Got(f)
+                f.cmdHisDeleteOne.PerformClick()
+                f.cmdHisDeleteOne.PerformClick()
+                f.cmdClose.PerformClick()
+            End Sub), Ui.No, Ui.Yes)
+        Ui.Answer(Ui.OnForm(Of frmLayout)(
+            Sub(f)
+                f.cmdHisOpen.PerformClick()
+                strGot.Add(f.lstHis.Items.Count.ToString)
+                f.cmdHisDeleteAll.PerformClick()
+                strGot.Add(f.lstHis.Items.Count.ToString)
+                f.cmdHisDeleteAll.PerformClick()
+                strGot.Add(f.lstHis.Items.Count.ToString)
+                f.cmdClose.PerformClick()
+            End Sub), Ui.No, Ui.Yes)
         mRibbon.mnuPrintSetting.PerformClick()
         Dim strAfterFirst As String() = Setting("frmLayout_History.ini")
         mRibbon.mnuPrintSetting.PerformClick()
 
-        Assert.That(strFiles, Has.Member("TOP_LEFT:" & basBenry.pMSG_COMPANY_NAME).And.Member("FILE_LOG:" & strLogo).And.Member("TOP:2.5").And.Member("TOP_CENTER:" & basBenry.pMSG_SHEET_NAME))
+        Assert.That(strFiles, Has.Member("TOP_LEFT:" & pMSG_COMPANY_NAME).And.Member("FILE_LOG:" & strLogo).And.Member("TOP:2.5").And.Member("TOP_CENTER:" & pMSG_SHEET_NAME))
         Assert.That(strGot, [Is].EqualTo({"True|2", "False", String.Join("|", strA),
             String.Join("|", {NON, NON, strA(2), NON, NON, NON}), String.Join("|", strA),
             String.Join("|", {strA(0), strA(1), NON, NON, NON, NON}), String.Join("|", Enumerable.Repeat(NON, 6)), "1", "1", "0"}))
