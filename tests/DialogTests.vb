@@ -283,6 +283,7 @@ Public Class DialogTests
     Public Sub SheetPrintSelectAllNoneAndPrintTogether()
         Start()
         Dim intChecked As New List(Of Integer)
+        Dim strActive As String = ""
         Ui.Answer(Ui.OnForm(Of frmSheetPrint)(
             Sub(f)
                 f.cmdPrint1Sheet.PerformClick()
@@ -298,6 +299,7 @@ Public Class DialogTests
                 intChecked.Add(f.lstSheet.CheckedItems.Count)
                 f.lstSheet.SetItemChecked(1, True)
                 f.cmdPrintSelectAll.PerformClick()
+                strActive = App.ActiveSheet.Name
                 f.lstSheet.SetItemChecked(2, True)
                 f.cmdPrintSelectAll.PerformClick()
                 f.cmdClose.PerformClick()
@@ -306,6 +308,7 @@ Public Class DialogTests
 
         Assert.That(intChecked, [Is].EqualTo({3, 0, 3, 0}))
         Assert.That(PrintJobs(), [Is].EqualTo({"Sheet2 copies=1 collate=True", "Sheet2,Sheet3 copies=1 collate=True"}))
+        Assert.That(strActive, [Is].EqualTo("Sheet1"), "one sheet prints on its own, no group is selected")
         Assert.That(App.ActiveWindow.SelectedSheets.Count, [Is].EqualTo(2), "the group stays selected")
     End Sub
 #End Region
