@@ -73,6 +73,11 @@ Friend NotInheritable Class Ui
 
     Private Shared Sub mTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles mTimer.Tick
         Dim objForms As List(Of Form) = Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal AndAlso f.Visible).ToList()
+        ' A dialog shown again (Mono's FontDialog reuses its form) is a new dialog.
+        For Each f As Form In mSeenAt.Keys.Except(objForms).ToList()
+            mSeenAt.Remove(f)
+            mAnswered.Remove(f)
+        Next
         For Each f As Form In objForms
             If mAnswered.ContainsKey(f) Then
                 ' An answer that left its dialog open would block the test for ever.
