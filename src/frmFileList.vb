@@ -1193,7 +1193,7 @@ NextStep:
             ' DateDiff counts minute boundaries crossed, not elapsed minutes. 10:59:50 to 11:00:10
             ' gives 1.
             txtPrevMinute.Text = DateDiff(DateInterval.Minute, dtePrev, Now).ToString
-            txtFileCount.Text = lngRecC.ToString("#,0")
+            txtFileCount.Text = (lngRecC - 1).ToString("#,0")
 
         End If
 
