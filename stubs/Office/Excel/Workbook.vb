@@ -79,8 +79,14 @@ Namespace Microsoft.Office.Interop.Excel
             App.Workbooks.Remove(Me)
         End Sub
 
-        ' Writes an .xlsx (see ExcelFiles.vb); the book takes the file's name.
+        ' Writes an .xlsx (see ExcelFiles.vb); the book takes the file's name. Like Excel, it
+        ' refuses the name of another open book.
         Public Sub SaveAs(Filename As String)
+            For Each book As Workbook In App.Workbooks
+                If book IsNot Me AndAlso String.Equals(book.Name, Workbooks.FileNamePart(Filename), StringComparison.OrdinalIgnoreCase) Then
+                    Throw New InvalidOperationException("Cannot save with the name of another open workbook: " & book.Name)
+                End If
+            Next
             XlsxFile.Save(Me, Filename)
             SetFullName(Filename)
         End Sub
