@@ -145,7 +145,7 @@ Namespace Microsoft.Office.Tools.Ribbon
         Public ReadOnly Property Control As RibbonControl
     End Class
 
-    ''' <summary>What every ribbon part has: a name and a label, and the designer's layout calls.</summary>
+    ''' <summary>What every ribbon part (and the ribbon) has: a name, a label and the designer's layout calls.</summary>
     Public MustInherit Class RibbonComponent
         Inherits Component
 
@@ -210,7 +210,7 @@ Namespace Microsoft.Office.Tools.Ribbon
     End Class
 
     Public MustInherit Class RibbonBase
-        Inherits Component
+        Inherits RibbonComponent
 
         Protected Sub New(ByVal factory As RibbonFactory)
             Me.Factory = factory
@@ -218,15 +218,8 @@ Namespace Microsoft.Office.Tools.Ribbon
 
         Public ReadOnly Property Factory As RibbonFactory
         Public ReadOnly Property Tabs As New List(Of RibbonTab)
-        Public Property Name As String = ""
         Public Property RibbonType As String = ""
         Public Event Load(ByVal sender As Object, ByVal e As RibbonUIEventArgs)
-
-        Public Sub SuspendLayout()
-        End Sub
-
-        Public Sub ResumeLayout(ByVal performLayout As Boolean)
-        End Sub
 
         Friend Sub RaiseLoad()
             RaiseEvent Load(Me, New RibbonUIEventArgs())
