@@ -551,6 +551,7 @@ exit_GetGridRows:
         Dim strw As String = ""
         Dim strFullFile As String = pGetFileFull2LoadSheetSetting()     ' Benry設定.tsv  
         Dim swStream As System.IO.StreamWriter = Nothing
+        Dim strCells() As String = Nothing
 
 
         Try
@@ -569,6 +570,12 @@ exit_GetGridRows:
                 strw &= vbTab & pIn2String(objGrid(COL_作成者名, rwc).Value, False, "", False).ToUpper
                 strw &= vbTab & pIn2String(objGrid(COL_作成日, rwc).Value, False, "", False).ToUpper
                 swStream.WriteLine(strw)
+                ' Grid row rwc is pinfR(rwc): it takes the saved names, as GetGridRows would read them.
+                strCells = strw.Split(vbTab)
+                pinfR(rwc).strCELL_会社名 = strCells(1).Trim
+                pinfR(rwc).strCELL_作成者名 = strCells(2).Trim
+                pinfR(rwc).strCELL_作成日 = strCells(3).Trim
+                pinfR(rwc).bolSetCell = True
             Next
 
             swStream.WriteLine("#End")

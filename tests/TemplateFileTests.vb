@@ -156,12 +156,17 @@ Public Class TemplateFileTests
     <Test>
     Public Sub TemplateSheetsLoadedAfterTheLastSheetWithTheSavedCells()
         Start(MakeTemplate())
-        File.WriteAllLines(Path.Combine(SettingsFolder, "LoadSheetSetting.ini"),
-            {"#Start", "表紙" & vbTab & "B2" & vbTab & "C3" & vbTab & "D4", "明細" & vbTab & "A2" & vbTab & vbTab & "E5", "#End"}, SJIS)
         Dim strListed As String() = Nothing
         Dim strGrid As String() = Nothing
+        ' Typed and saved in the same dialog, then loaded at once.
         Dim Work = Sub(f As frmLoadSheet)
                        strListed = Names(f.lstSheet.Items)
+                       f.objGrid(2, 0).Value = "b2"
+                       f.objGrid(3, 0).Value = "C3"
+                       f.objGrid(4, 0).Value = "D4"
+                       f.objGrid(2, 1).Value = "A2"
+                       f.objGrid(4, 1).Value = "E5"
+                       f.cmdSave.PerformClick()
                        strGrid = GridRows(f)
                        f.lstSheet.SetItemChecked(0, True)
                        f.lstSheet.SetItemChecked(1, True)
@@ -171,7 +176,7 @@ Public Class TemplateFileTests
         mRibbon.mnuLoadSheet.PerformClick()
 
         Assert.That(strListed, [Is].EqualTo({"表紙", "明細", "図形"}))
-        Assert.That(strGrid, [Is].EqualTo({"1|表紙|B2|C3|D4", "2|明細|A2||E5", "3|図形|||"}))
+        Assert.That(strGrid, [Is].EqualTo({"1|表紙|b2|C3|D4", "2|明細|A2||E5", "3|図形|||"}), "the grid stays as typed")
         Assert.That(Names(App.ActiveWorkbook.Sheets), [Is].EqualTo({"Sheet1", "Sheet2", "表紙", "明細"}))
         Dim objCover As Excel.Worksheet = App.ActiveWorkbook.Sheets("表紙")
         Assert.That({objCover.Range("A1").Value, objCover.Range("B2").Value, objCover.Range("C3").Value, objCover.Range("D4").Value},
