@@ -41,18 +41,6 @@ Public Class DialogTests
         Raise(ctl, "DragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, paths), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
     End Sub
 
-    ''' <summary>The paths the Explorer stand-in was asked to open (it runs as its own process).</summary>
-    Private Shared Function Opened(ByVal intCount As Integer) As String()
-        Dim datUntil As DateTime = Now.AddSeconds(20)
-        Dim strLines As String() = {}
-        Do
-            If File.Exists(OpenedLog) Then strLines = File.ReadAllLines(OpenedLog)
-            If strLines.Length >= intCount OrElse Now > datUntil Then Exit Do
-            Threading.Thread.Sleep(100)
-        Loop
-        Return strLines.Select(Function(s) s.Split(vbTab(0))(1).Trim(""""c).Replace("\", "/")).ToArray()
-    End Function
-
     ''' <summary>The print jobs: "sheets copies=n collate=b" per line of the print log.</summary>
     Private Shared Function PrintJobs() As String()
         If Not File.Exists(Excel.Application.PrintLogPath) Then Return {}

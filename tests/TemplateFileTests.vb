@@ -368,11 +368,7 @@ Public Class TemplateFileTests
         Assert.That(Ui.Messages, [Is].EqualTo({"ファイルは追加できません.", "複数は設定できません.",
             "このフォルダは追加できません" & vbCrLf & "C:\", "このフォルダは追加できません" & vbCrLf & "C:\Windows"}))
         Assert.That(strSeen, [Is].EqualTo({"0 0", strDir & "/up 12", "1 11", strDir}), "lowercased; all ticked when one is added")
-        Dim objWatch As Stopwatch = Stopwatch.StartNew()
-        Do Until File.Exists(OpenedLog) OrElse objWatch.ElapsedMilliseconds > 10000
-            Threading.Thread.Sleep(100)
-        Loop
-        Assert.That(File.ReadAllLines(OpenedLog), [Is].EqualTo({"explorer.exe" & vbTab & strDir}))
+        Assert.That(Opened(1), [Is].EqualTo({strDir}))
     End Sub
 
     <Test>

@@ -61,6 +61,18 @@ Public MustInherit Class AddInTest
         End Get
     End Property
 
+    ''' <summary>The paths the Explorer stand-in was asked to open (it runs as its own process).</summary>
+    Protected Shared Function Opened(ByVal intCount As Integer) As String()
+        Dim datUntil As DateTime = Now.AddSeconds(20)
+        Dim strLines As String() = {}
+        Do
+            If File.Exists(OpenedLog) Then strLines = File.ReadAllLines(OpenedLog)
+            If strLines.Length >= intCount OrElse Now > datUntil Then Exit Do
+            Threading.Thread.Sleep(100)
+        Loop
+        Return strLines.Select(Function(s) s.Split(vbTab(0))(1).Trim(""""c).Replace("\", "/")).ToArray()
+    End Function
+
     ''' <summary>The settings folder the add-in uses.</summary>
     Protected Shared ReadOnly Property SettingsFolder As String
         Get

@@ -1,3 +1,4 @@
+Imports System.Diagnostics
 Imports System.Reflection
 
 ''' <summary>
@@ -92,25 +93,43 @@ Friend NotInheritable Class Ui
                 mSeenAt(f) = DateTime.Now
                 Continue For
             End If
-            ' The dialog's Load and Shown work has run by now.
             If (DateTime.Now - mSeenAt(f)).TotalMilliseconds < 150 Then Continue For
-            mAnswered(f) = DateTime.Now
-            Dim strWhat As String = Describe(f)
-            If strWhat.StartsWith("message box ") Then Messages.Add(strWhat.Substring(13, strWhat.Length - 14))
-            If mAnswers.Count = 0 Then
-                Unexpected.Add("no answer for " & strWhat)
-                f.DialogResult = DialogResult.Cancel
-                Continue For
-            End If
-            Dim objAnswer As Action(Of Form) = mAnswers.Dequeue()
-            f.BeginInvoke(New MethodInvoker(Sub()
-                                                 Try
-                                                     objAnswer(f)
-                                                 Catch ex As Exception
-                                                     Unexpected.Add(strWhat & ": " & ex.ToString)
-                                                     f.DialogResult = DialogResult.Cancel
-                                                 End Try
-                                             End Sub))
+            Dim objForm As Form = f
+            f.BeginInvoke(New MethodInvoker(Sub() AnswerNow(objForm)))
         Next
     End Sub
+
+    ''' <summary>
+    ''' Answers the dialog once its Load and Shown work has run. That work may call DoEvents, which
+    ''' runs this too: then a later tick tries again (for up to 5 s).
+    ''' </summary>
+    Private Shared Sub AnswerNow(ByVal f As Form)
+        If mAnswered.ContainsKey(f) OrElse Not mSeenAt.ContainsKey(f) Then Return
+        If InDoEvents() AndAlso (DateTime.Now - mSeenAt(f)).TotalSeconds < 5 Then Return
+        mAnswered(f) = DateTime.Now
+        Dim strWhat As String = Describe(f)
+        If strWhat.StartsWith("message box ") Then Messages.Add(strWhat.Substring(13, strWhat.Length - 14))
+        If mAnswers.Count = 0 Then
+            Unexpected.Add("no answer for " & strWhat)
+            f.DialogResult = DialogResult.Cancel
+            Return
+        End If
+        Try
+            mAnswers.Dequeue()(f)
+        Catch ex As Exception
+            Unexpected.Add(strWhat & ": " & ex.ToString)
+            f.DialogResult = DialogResult.Cancel
+        End Try
+    End Sub
+
+    ''' <summary>True when a DoEvents runs above the innermost dialog loop.</summary>
+    Private Shared Function InDoEvents() As Boolean
+        For Each objFrame As StackFrame In New StackTrace().GetFrames()
+            Select Case objFrame.GetMethod().Name
+                Case "DoEvents" : Return True
+                Case "RunLoop" : Return False
+            End Select
+        Next
+        Return False
+    End Function
 End Class
