@@ -608,6 +608,7 @@ Module basBenry
                     strr.Close()
                     iRet = eRetCode.ok
                 Catch e As Exception
+                    strr.Close()
                     strMsg = "pGetSaveSettingLayout.Get.で処理エラーがありました."
                     strMsg &= vbCrLf & " " & e.Message
                     strMsg &= vbCrLf & "のエラーがありました."
@@ -815,7 +816,7 @@ Module basBenry
                 ElseIf rPs.strTopC = pMSG_COMPANY_LOGO Then
                     objG = objSh.PageSetup.CenterHeaderPicture
                     objG.Filename = infInp.strFileLogo
-                    objG.CropRight = 100
+                    objG.CropRight = 0
                     objG.ToString()
                     .CenterHeader = "&G" ' 図の名前を入れる。 NAME: &G
                     If intLogoPar < 1.0 Then

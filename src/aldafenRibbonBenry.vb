@@ -786,6 +786,7 @@ Public Class aldafenRibbonBenry
             Return eRetCode.ok
         Catch ex As Exception
             strMsg = ex.Message
+            MsgBox(strMsg, MsgBoxStyle.Critical, "確認")
             Exit Function
         End Try
 
@@ -868,8 +869,8 @@ Public Class aldafenRibbonBenry
         System.Windows.Forms.Application.DoEvents()
 
         ' Calculation, events and screen updating are switched off so that flag changes do not
-        ' trigger recalculation or redraw. They are switched back on after the loop, followed by a
-        ' full Calculate.
+        ' trigger recalculation or redraw. They are switched back on after the loop, also when a
+        ' flag call throws, followed by a full Calculate.
         objExl.Calculation = Microsoft.Office.Interop.Excel.XlCalculation.xlCalculationManual
         objExl.EnableEvents = False
         objExl.ScreenUpdating = False
@@ -886,23 +887,25 @@ Public Class aldafenRibbonBenry
 
 
         'エラーマークの削除
-        For lngRow = 1 To lngMaxR
-            For intCol = 1 To lngMaxC
-                objRange = objSh.Cells(lngRow, intCol)
-                objRange.Errors(Microsoft.Office.Interop.Excel.XlErrorChecks.xlEmptyCellReferences).Ignore = True
-                objRange.Errors(Microsoft.Office.Interop.Excel.XlErrorChecks.xlEvaluateToError).Ignore = True
-                objRange.Errors(Microsoft.Office.Interop.Excel.XlErrorChecks.xlInconsistentFormula).Ignore = True
-                objRange.Errors(Microsoft.Office.Interop.Excel.XlErrorChecks.xlNumberAsText).Ignore = True
-                objRange.Errors(Microsoft.Office.Interop.Excel.XlErrorChecks.xlOmittedCells).Ignore = True
-                objRange.Errors(Microsoft.Office.Interop.Excel.XlErrorChecks.xlTextDate).Ignore = True
-                objRange.Errors(Microsoft.Office.Interop.Excel.XlErrorChecks.xlUnlockedFormulaCells).Ignore = True
+        Try
+            For lngRow = 1 To lngMaxR
+                For intCol = 1 To lngMaxC
+                    objRange = objSh.Cells(lngRow, intCol)
+                    objRange.Errors(Microsoft.Office.Interop.Excel.XlErrorChecks.xlEmptyCellReferences).Ignore = True
+                    objRange.Errors(Microsoft.Office.Interop.Excel.XlErrorChecks.xlEvaluateToError).Ignore = True
+                    objRange.Errors(Microsoft.Office.Interop.Excel.XlErrorChecks.xlInconsistentFormula).Ignore = True
+                    objRange.Errors(Microsoft.Office.Interop.Excel.XlErrorChecks.xlNumberAsText).Ignore = True
+                    objRange.Errors(Microsoft.Office.Interop.Excel.XlErrorChecks.xlOmittedCells).Ignore = True
+                    objRange.Errors(Microsoft.Office.Interop.Excel.XlErrorChecks.xlTextDate).Ignore = True
+                    objRange.Errors(Microsoft.Office.Interop.Excel.XlErrorChecks.xlUnlockedFormulaCells).Ignore = True
 
+                Next
             Next
-        Next
-
-        objExl.ScreenUpdating = True
-        objExl.Calculation = Microsoft.Office.Interop.Excel.XlCalculation.xlCalculationAutomatic
-        objExl.EnableEvents = True
+        Finally
+            objExl.ScreenUpdating = True
+            objExl.Calculation = Microsoft.Office.Interop.Excel.XlCalculation.xlCalculationAutomatic
+            objExl.EnableEvents = True
+        End Try
         objExl.Calculate()
 
         objSh.Range(strA1).Select()
@@ -993,6 +996,8 @@ Public Class aldafenRibbonBenry
 
 
         Catch ex As Exception
+            If objWb IsNot Nothing Then objWb.Close()
+            MsgBox("ExlLoadSheet.でエラーがありました." & vbCrLf & ex.Message, MsgBoxStyle.OkOnly, "確認")
         End Try
 
         ' Screen updating is restored after the Try, so it also runs after a failure.
@@ -1068,10 +1073,10 @@ Public Class aldafenRibbonBenry
 
             strFilePath = pAdd_PathFileNet(strPath, strFileName)
             pRetVal = pChk_File(strFilePath)
-            ' When pChk_File does not report failed, the name is extended with "-" and the sheet
-            ' name.
-            If pRetVal <> eRetCode.failed Then
-                strFileName = objWb.Name.Replace("xlsx", "") _
+            ' When pChk_File does not report failed, or the name is the open source book's own
+            ' (Excel refuses to save under it), the name is extended with "-" and the sheet name.
+            If pRetVal <> eRetCode.failed OrElse strFileName = objWb.Name Then
+                strFileName = objWb.Name.Replace(".xlsx", "") _
                             & "-" & objWkSh.Name & ".xlsx"
                 strFilePath = pAdd_PathFileNet(strPath, strFileName)
             End If
@@ -1185,6 +1190,8 @@ Public Class aldafenRibbonBenry
             End If
 
         Catch ex As Exception
+            If objWb IsNot Nothing Then objWb.Close()
+            MsgBox("ExlCopyShapes.でエラーがありました." & vbCrLf & ex.Message, MsgBoxStyle.OkOnly, "確認")
         Finally
         End Try
         ' Restored outside the Try, so they also run after a failure.

@@ -97,6 +97,7 @@ Public Class SheetCommandTests
             Assert.That(.LeftHeader, [Is].EqualTo(FONT & "Galratec"))
             Assert.That(.CenterHeader, [Is].EqualTo("&G"))
             Assert.That(.CenterHeaderPicture.Filename, [Is].EqualTo(strLogo))
+            Assert.That(.CenterHeaderPicture.CropRight, [Is].EqualTo(0), "the logo is not cut")
             Assert.That(.RightHeader, [Does].StartWith(FONT & "作成日:" & Today))
             Assert.That(.RightHeader, [Does].EndWith(vbLf & "変更日:" & Today & "   (1)"))
             Assert.That(.LeftFooter, [Is].EqualTo(FONT & "FileName:&F"))

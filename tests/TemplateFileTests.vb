@@ -66,6 +66,13 @@ Public Class TemplateFileTests
             Assert.That(objRead.Sheets(1).Range("A1").Value, [Is].EqualTo("y"))
             Assert.That(objRead.Sheets(1).Range("C3").Value, [Is].EqualTo("z"))
         Next
+
+        ' A saved book's own name is taken by the open book, so the longer name is used at once.
+        App.Workbooks("book.xlsx").Activate()
+        App.Workbooks("book.xlsx").Sheets("Sheet2").Activate()
+        Ui.Answer(Ui.Yes)
+        mRibbon.mnuSheetNewBk.PerformClick()
+        Assert.That(File.Exists(Path.Combine(TestEnvironment.Desktop, "book-Sheet2.xlsx")), [Is].True)
     End Sub
 
     ' ---- J13 シートのPDF出力 ----
