@@ -128,11 +128,14 @@ Public Class frmCopyShapes
             End If
             soapWK.Close()
         Catch ex As Exception
+            strMsg = "ExlShapesList.でエラーがありました."
+            strMsg &= vbCrLf & " " & ex.Message
+            MessageBox.Show(Me, strMsg, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         Finally
             Try
                 ' Quit sits in Finally so the Excel instance ends on every path, including the
-                ' Exit Sub after a missing file. Errors here are swallowed, so a failure mid-loop
-                ' leaves a partial list.
+                ' Exit Sub after a missing file. Errors of Quit are swallowed. A failure mid-loop
+                ' leaves a partial list, after its message.
                 soapXl.Quit()
             Catch ex As Exception
             End Try

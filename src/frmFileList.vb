@@ -415,7 +415,12 @@ ExitSub:
     End Sub
 
     Private Sub lstFolder_DragEnter(sender As Object, e As DragEventArgs) Handles lstFolder.DragEnter
-        e.Effect = DragDropEffects.Copy
+        ' Only files and folders are accepted: the drop reads the FileDrop data.
+        If e.Data.GetDataPresent(DataFormats.FileDrop) Then
+            e.Effect = DragDropEffects.Copy
+        Else
+            e.Effect = DragDropEffects.None
+        End If
     End Sub
 
     ''' <summary>
@@ -1171,7 +1176,7 @@ NextStep:
                 objXlsApp.ActiveWindow.FreezePanes = True
 
             Catch ex As Exception
-
+                Throw
             End Try
 
         Catch ex As Exception
@@ -1182,12 +1187,13 @@ NextStep:
 
         End Try
 
-        ' On stop the previous times and count are kept, but the settings are still saved below.
+        ' On stop or an error the previous times and count are kept, but the settings are still
+        ' saved below.
         If mbolStop Then
             strMsg = "中止しました."
             MessageBox.Show(strMsg, "確認", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
-        Else
+        ElseIf strMsg.Length = 0 Then
             txtPrevTimeFrom.Text = dtePrev.ToString("yyyy/MM/dd HH:mm:ss")
             txtPrevTimeTo.Text = Now.ToString("yyyy/MM/dd HH:mm:ss")
             ' DateDiff counts minute boundaries crossed, not elapsed minutes. 10:59:50 to 11:00:10

@@ -729,7 +729,12 @@ Exit_lbl:
     End Sub
 
     Private Sub txtFileTemplate_DragEnter(sender As Object, e As DragEventArgs) Handles txtFileLogo.DragEnter
-        e.Effect = DragDropEffects.Copy
+        ' Only files and folders are accepted: the drop reads the FileDrop data.
+        If e.Data.GetDataPresent(DataFormats.FileDrop) Then
+            e.Effect = DragDropEffects.Copy
+        Else
+            e.Effect = DragDropEffects.None
+        End If
     End Sub
 
     Private Sub TextBox_KeyPress(ByVal sender As Object, _
@@ -753,7 +758,9 @@ Exit_lbl:
                                                                                                cmbLowR.GotFocus, _
                                                                                                cmbLowL.GotFocus, _
                                                                                                cmbTopR.GotFocus, _
-                                                                                               cmbTopL.GotFocus
+                                                                                               cmbTopL.GotFocus, _
+                                                                                               cmbTopC.GotFocus, _
+                                                                                               cmbLowC.GotFocus
 
         'ComboBox がフォーカスを取得した時に実行される
         If mbolShown = False Then Exit Sub
@@ -1121,6 +1128,7 @@ Exit_lbl2:
                 ExlSetMarginSheet(objSh, infInp)
             Next
         Catch ex As Exception
+            MessageBox.Show(Me, "ExlSetMarginSheetAll で処理エラーがありました." & vbCrLf & " " & ex.Message, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try
         '
         lblMessageStatus.Visible = False
@@ -1129,8 +1137,8 @@ Exit_lbl2:
     End Function
 
     ''' <summary>
-    ''' Exceptions are swallowed, so margins set before a failing property stay on the sheet and the
-    ''' rest are skipped.
+    ''' An exception is shown; margins set before a failing property stay on the sheet and the rest
+    ''' are skipped.
     ''' </summary>
     Private Function ExlSetMarginSheet(ByVal objSh As Excel.Worksheet, _
                                        ByVal infInp As pinfSettingLayout) As eRetCode
@@ -1154,6 +1162,10 @@ Exit_lbl2:
                 .RightMargin = infInp.sgnRight * 28.8F
             End With
         Catch ex As Exception
+            strErr = "ExlSetMarginSheet で処理エラーがありました."
+            strErr += vbCrLf & " シート : " & objSh.Name
+            strErr += vbCrLf & " " & ex.Message
+            MessageBox.Show(Me, strErr, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try
         Return rRet
     End Function
@@ -1267,9 +1279,8 @@ Exit_lbl2:
             Dim rSw = New StreamWriter(strFile, False, Encoding.GetEncoding("Shift-JIS"))
             Try
                 For intCnt = 0 To lstHis.Items.Count - 1
-                    ' Trim also removes tabs, so an entry whose first or last field is empty is
-                    ' written with fewer than six fields.
-                    rSw.WriteLine(lstHis.Items(intCnt).trim)
+                    ' Only spaces are trimmed: the tabs keep all six fields, empty ones too.
+                    rSw.WriteLine(lstHis.Items(intCnt).Trim(" "c))
                 Next intCnt
                 '
                 ' ストリームを閉じる
@@ -1375,7 +1386,7 @@ Exit_lbl2:
                     Exit For
                 End If
             Next
-            rRet = eRetCode.ok
+            If pRetVal = eRetCode.ok Then rRet = eRetCode.ok
         Catch ex As Exception
             strErr = "ExlSheetAllHeaderFooterString で処理エラーがありました."
             strErr += vbCrLf & " " & ex.Message

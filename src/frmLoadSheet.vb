@@ -278,6 +278,7 @@ Exit_cmdSave_Click:
             End If
 
             SetGridRows()
+            retc = basComm.eRetCode.ok
         Catch ex As Exception
             strMsg = "ExlLoadSheetList.でエラーがありました."
             strMsg &= vbCrLf & " " & ex.Message
@@ -308,6 +309,7 @@ exit_ExlLoadSheetList:
 
         ' グリッドのイベント抑止（無限ループ防止）
         If mbolGridEventsIni Then
+            objGraphics.Dispose()
             Exit Sub
         End If
         mbolGridEventsIni = True
@@ -400,6 +402,7 @@ exit_ExlLoadSheetList:
 
         ' グリッドのイベント抑止解除（無限ループ防止）
         mbolGridEventsIni = False
+        objGraphics.Dispose()
 
     End Sub
 
@@ -522,6 +525,7 @@ exit_ExlLoadSheetList:
             retc = basComm.eRetCode.ok
 
         Catch ex As Exception
+            If srStream IsNot Nothing Then srStream.Close()
 
             strMsg = "SetGridRows.でエラーがありました."
             strMsg &= vbCrLf & " " & ex.Message

@@ -294,7 +294,12 @@ GoExit:
     ''' <remarks></remarks>
     Private Sub txtFileTemplate_DragEnter(sender As Object, e As DragEventArgs) Handles txtFileTemplate.DragEnter
         'ドラッグアンドドロップの許可
-        e.Effect = DragDropEffects.Copy
+        ' Only files and folders are accepted: the drop reads the FileDrop data.
+        If e.Data.GetDataPresent(DataFormats.FileDrop) Then
+            e.Effect = DragDropEffects.Copy
+        Else
+            e.Effect = DragDropEffects.None
+        End If
 
     End Sub
     ''' <summary>

@@ -24,7 +24,7 @@ Public Class frmSheetList
 
         Dim xlWorkBook As Excel.Workbook = Globals.ThisAddIn.Application.ActiveWorkbook
 
-        Dim objSht As Excel.Worksheet = Nothing
+        Dim objSht As Object = Nothing
         Dim lngSheets As Integer = 0
         lstSheet.Items.Clear()
         Try

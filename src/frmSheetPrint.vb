@@ -26,7 +26,7 @@ Public Class frmSheetPrint
         lstSheet.ContextMenuStrip = objMenu     '右クリックメニュー(全て選択/全て解除)
 
         Dim objBook As Excel.Workbook = Globals.ThisAddIn.Application.ActiveWorkbook
-        Dim objSheet As Excel.Worksheet = Nothing
+        Dim objSheet As Object = Nothing
 
         'シート数分ループ
         Dim intRow As Integer = 0
@@ -179,10 +179,14 @@ Public Class frmSheetPrint
             Next
             objApp.ActiveWindow.Caption = strTitle
         Catch ex As Exception
+            strSheetErrorRowAll += 1
+            ReDim Preserve strSheetErrorNameAll(strSheetErrorRowAll)
+            strSheetErrorNameAll(strSheetErrorRowAll) = "印刷エラー." & ex.Message
         End Try
 
         If strSheetErrorRowAll = -1 Then
         Else
+            MessageBox.Show(Me, String.Join(vbCrLf, strSheetErrorNameAll), "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End If
 
         ' This runs even when printing fails, because the Try above catches every exception, so
@@ -240,10 +244,14 @@ Public Class frmSheetPrint
             objApp.ActiveWindow.Caption = strTitle
 
         Catch ex As Exception
+            strSheetErrorRowAll += 1
+            ReDim Preserve strSheetErrorNameAll(strSheetErrorRowAll)
+            strSheetErrorNameAll(strSheetErrorRowAll) = "印刷エラー." & ex.Message
         End Try
 
         If strSheetErrorRowAll = -1 Then
         Else
+            MessageBox.Show(Me, String.Join(vbCrLf, strSheetErrorNameAll), "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End If
 
         pShowMessageLabel(Me, lblMessage, False, "印刷中です...", 3)

@@ -41,6 +41,13 @@ Public Class DialogTests
         Raise(ctl, "DragDrop", New DragEventArgs(New DataObject(DataFormats.FileDrop, paths), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
     End Sub
 
+    ''' <summary>Drags plain text over the control; returns the effect its DragEnter allows.</summary>
+    Private Shared Function DragText(ByVal ctl As Control) As DragDropEffects
+        Dim e As New DragEventArgs(New DataObject(DataFormats.Text, "x"), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)
+        Raise(ctl, "DragEnter", e)
+        Return e.Effect
+    End Function
+
     ''' <summary>The print jobs: "sheets copies=n collate=b" per line of the print log.</summary>
     Private Shared Function PrintJobs() As String()
         If Not File.Exists(Excel.Application.PrintLogPath) Then Return {}
@@ -158,6 +165,7 @@ Public Class DialogTests
         Dim strGot As New List(Of String)
         Ui.Answer(Ui.OnForm(Of frmSetting)(
             Sub(f)
+                strGot.Add(DragText(f.txtFileTemplate).ToString)
                 Drop(f.txtFileTemplate, strTemplate)
                 strGot.Add(f.txtFileTemplate.Text)
                 Drop(f.txtFileTemplate, TestEnvironment.Home)
@@ -173,7 +181,7 @@ Public Class DialogTests
         Ui.Answer(Enumerable.Repeat(Ui.OK, 4).ToArray())
         mRibbon.mnuSetting.PerformClick()
 
-        Assert.That(strGot, [Is].EqualTo({strTemplate, strTemplate}))
+        Assert.That(strGot, [Is].EqualTo({"None", strTemplate, strTemplate}), "text is not dropped")
         Assert.That(Ui.Messages, [Is].EqualTo({"フォルダは追加できませんでした.", "複数は設定できません.", "拡張子 xlsx (Excel)以外は追加できません.", "書式ファイルが存在しません."}))
         Assert.That(Opened(2), [Is].EquivalentTo({strTemplate, SettingsFolder}))
     End Sub
@@ -259,12 +267,15 @@ Public Class DialogTests
                 f.lstSheet.SetItemChecked(0, True)
                 f.lstSheet.SetItemChecked(2, True)
                 f.cmdPrint1Sheet.PerformClick()
+                Sheet("Sheet3").Name = "表"
+                f.cmdPrint1Sheet.PerformClick()
                 f.cmdClose.PerformClick()
-            End Sub))
+            End Sub), Ui.OK)
         mRibbon.mnuSheetPrint.PerformClick()
 
         Assert.That(strItems, [Is].EqualTo({"Sheet1", "Sheet2", "Sheet3"}))
-        Assert.That(PrintJobs(), [Is].EqualTo({"Sheet1 copies=1 collate=True", "Sheet3 copies=1 collate=True"}))
+        Assert.That(PrintJobs(), [Is].EqualTo({"Sheet1 copies=1 collate=True", "Sheet3 copies=1 collate=True", "Sheet1 copies=1 collate=True"}))
+        Assert.That(Ui.Messages, [Is].EqualTo({"印刷エラー.Subscript out of range: no sheet named 'Sheet3'."}), "the failure is told")
     End Sub
 
     <Test>
@@ -422,6 +433,7 @@ Public Class DialogTests
                 f.cmbPageFormat.Text = "?"
                 f.txtFileLogo.Text = Path.Combine(TestEnvironment.Home, "gone.jpg")
                 f.cmdSetStringAll.PerformClick()
+                strLogoText.Add(DragText(f.txtFileLogo).ToString)
                 Drop(f.txtFileLogo, strPng)
                 strLogoText.Add(f.txtFileLogo.Text)
                 Drop(f.txtFileLogo, strLogo)
@@ -436,7 +448,7 @@ Public Class DialogTests
         Assert.That(Ui.Messages, [Is].EqualTo({"ヘッダーに[ 文字 : ページ番号 ]が複数設定されています.", "ヘッダーに[ 文字 : ファイル名 ]が複数設定されています.",
             "フッターに[ 文字 : ページ番号 ]が複数設定されています.", "フッターに[ 文字 : ファイル名 ]が複数設定されています.",
             "会社ロゴが複数設定されています.", "会社ロゴファイルが存在しません." & vbCrLf & " gone.jpg", "拡張子 jpg 以外は追加できません."}))
-        Assert.That(strLogoText, [Is].EqualTo({Path.Combine(TestEnvironment.Home, "gone.jpg"), strLogo}))
+        Assert.That(strLogoText, [Is].EqualTo({"None", Path.Combine(TestEnvironment.Home, "gone.jpg"), strLogo}), "text is not dropped")
         For Each strName As String In {"Sheet1", "Sheet2", "Sheet3"}
             With Sheet(strName).PageSetup
                 Assert.That({.LeftHeader, .CenterHeader, .RightHeader, .LeftFooter, .CenterFooter, .RightFooter},

@@ -351,6 +351,9 @@ Public Class TemplateFileTests
         Dim strSeen As New List(Of String)
         Dim Work = Sub(f As frmFileList)
                        f.cmdAddOffice.PerformClick()
+                       Dim eText As New DragEventArgs(New DataObject(DataFormats.Text, "x"), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)
+                       GetType(Control).GetMethod("OnDragEnter", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.lstFolder, {eText})
+                       strSeen.Add(eText.Effect.ToString)
                        Drop(f, Path.Combine(strDir, "a.txt"))
                        Drop(f, strDir, Path.Combine(strDir, "sub"))
                        Drop(f, "C:\")
@@ -374,7 +377,7 @@ Public Class TemplateFileTests
 
         Assert.That(Ui.Messages, [Is].EqualTo({"ファイルは追加できません.", "複数は設定できません.",
             "このフォルダは追加できません" & vbCrLf & "C:\", "このフォルダは追加できません" & vbCrLf & "C:\Windows"}))
-        Assert.That(strSeen, [Is].EqualTo({"0 0", strDir & "/up 12", "1 11", strDir}), "lowercased; all ticked when one is added")
+        Assert.That(strSeen, [Is].EqualTo({"None", "0 0", strDir & "/up 12", "1 11", strDir}), "text refused; lowercased; all ticked when one is added")
         Assert.That(Opened(1), [Is].EqualTo({strDir}))
     End Sub
 
@@ -431,6 +434,7 @@ Public Class TemplateFileTests
         Start()
         Dim strDir As String = MakeFiles()
         Dim strSeen As New List(Of String)
+        Dim objSh As Excel.Worksheet = Nothing
         Dim Work = Sub(f As frmFileList)
                        f.cmdAddOffice.PerformClick()
                        Drop(f, strDir)
@@ -444,23 +448,28 @@ Public Class TemplateFileTests
                        strSeen.Add(App.ActiveWorkbook.Sheets.Count.ToString)
                        f.cmdSerach.PerformClick()
                        strSeen.Add(f.txtPrevTimeFrom.Text & "|" & f.txtPrevTimeTo.Text & "|" & f.txtPrevMinute.Text & "|" & f.txtFileCount.Text)
+                       objSh = App.ActiveSheet
+                       App.ActiveWorkbook.Close()
+                       f.cmdSerach.PerformClick()
+                       strSeen.Add(f.txtPrevTimeFrom.Text & "|" & f.txtPrevTimeTo.Text & "|" & f.txtPrevMinute.Text & "|" & f.txtFileCount.Text)
                        f.lstFolder.SelectedIndex = 1
                        f.lstFolder.SelectedIndex = 0
                        strSeen.Add(f.txtPrevTimeFrom.Text & "|" & f.txtPrevTimeTo.Text & "|" & f.txtPrevMinute.Text & "|" & f.txtFileCount.Text)
                        f.Close()
                    End Sub
-        Ui.Answer(Ui.OnForm(Of frmFileList)(Work), Ui.OK, Ui.No, Ui.Yes)
+        Ui.Answer(Ui.OnForm(Of frmFileList)(Work), Ui.OK, Ui.No, Ui.Yes, Ui.Yes, Ui.OK)
         mRibbon.mnuFileList.PerformClick()
 
-        Assert.That(Ui.Messages, [Is].EqualTo({"拡張子が指定されていません.", "リストを作成します.", "リストを作成します."}))
+        Assert.That(Ui.Messages.Take(4), [Is].EqualTo({"拡張子が指定されていません.", "リストを作成します.", "リストを作成します.", "リストを作成します."}))
+        Assert.That(Ui.Messages(4), [Does].StartWith("SerchFolder.Save.で処理エラーがありました."), "no workbook: the failure is told")
         Assert.That(strSeen(0), [Is].EqualTo("2"), "No adds no sheet")
-        Dim objSh As Excel.Worksheet = App.ActiveSheet
         Assert.That(Listed(objSh), [Is].EqualTo({"a.txt|" & strDir & "/a.txt", "b.PDF|" & strDir & "/b.PDF", "c.csv|" & strDir & "/c.csv"}), "top folder only")
         Assert.That(objSh.Hyperlinks.Count, [Is].EqualTo(0))
         Dim strTimes As String() = strSeen(1).Split("|"c)
         Assert.That(strTimes.Take(2), Has.All.Matches("^\d{4}/\d\d/\d\d \d\d:\d\d:\d\d$"), "from, to")
         Assert.That(strTimes(2), [Does].Match("^\d+$"), "minutes")
         Assert.That(strTimes(3), [Is].EqualTo("3"), "files listed")
-        Assert.That(strSeen(2), [Is].EqualTo(" " & String.Join("| ", strTimes)), "saved with the folder")
+        Assert.That(strSeen(2), [Is].EqualTo(strSeen(1)), "a failed run keeps the last run's")
+        Assert.That(strSeen(3), [Is].EqualTo(" " & String.Join("| ", strTimes)), "saved with the folder")
     End Sub
 End Class
