@@ -416,11 +416,7 @@ ExitSub:
 
     Private Sub lstFolder_DragEnter(sender As Object, e As DragEventArgs) Handles lstFolder.DragEnter
         ' Only files and folders are accepted: the drop reads the FileDrop data.
-        If e.Data.GetDataPresent(DataFormats.FileDrop) Then
-            e.Effect = DragDropEffects.Copy
-        Else
-            e.Effect = DragDropEffects.None
-        End If
+        e.Effect = If(e.Data.GetDataPresent(DataFormats.FileDrop), DragDropEffects.Copy, DragDropEffects.None)
     End Sub
 
     ''' <summary>

@@ -730,11 +730,7 @@ Exit_lbl:
 
     Private Sub txtFileTemplate_DragEnter(sender As Object, e As DragEventArgs) Handles txtFileLogo.DragEnter
         ' Only files and folders are accepted: the drop reads the FileDrop data.
-        If e.Data.GetDataPresent(DataFormats.FileDrop) Then
-            e.Effect = DragDropEffects.Copy
-        Else
-            e.Effect = DragDropEffects.None
-        End If
+        e.Effect = If(e.Data.GetDataPresent(DataFormats.FileDrop), DragDropEffects.Copy, DragDropEffects.None)
     End Sub
 
     Private Sub TextBox_KeyPress(ByVal sender As Object, _
