@@ -830,9 +830,9 @@ Public Class aldafenRibbonBenry
         End If
 
         Try
-            ' The arguments are: PDF, the path, standard quality (0), document properties
+            ' The arguments are: PDF, the path, standard quality, document properties
             ' included, print areas honoured, all pages, and the file not opened afterwards.
-            objSh.ExportAsFixedFormat(Microsoft.Office.Interop.Excel.XlFixedFormatType.xlTypePDF, strFP, 0, True, False, , , False)
+            objSh.ExportAsFixedFormat(Microsoft.Office.Interop.Excel.XlFixedFormatType.xlTypePDF, strFP, xlQualityStandard, True, False, , , False)
 
         Catch ex As Exception
             Return
@@ -1167,7 +1167,7 @@ Public Class aldafenRibbonBenry
 
                         shp = objShZu.Shapes.Item(pstrShapes(intS))
                         shp.Select()
-                        sgnH = shp.Width / 28.8
+                        sgnH = shp.Width / psgn変換定数
                         objExl.Selection.Copy()
 
                         objWbMe.Activate()

@@ -1094,15 +1094,14 @@ NextStep:
                 objSheet.Columns("D:F").Select
                 objSheet.Columns("D:F").EntireColumn.AutoFit
                 With objXlsApp.Selection
-                    ' -4131 is left alignment, -4108 is center and -5002 is context reading order.
-                    .HorizontalAlignment = -4131
-                    .VerticalAlignment = -4108
+                    .HorizontalAlignment = xlLeft
+                    .VerticalAlignment = xlCenter
                     .WrapText = False
                     .Orientation = 0
                     .AddIndent = False
                     .IndentLevel = 0
                     .ShrinkToFit = False
-                    .ReadingOrder = -5002
+                    .ReadingOrder = xlContext
                     .MergeCells = False
                 End With
 
@@ -1110,16 +1109,16 @@ NextStep:
                 objSheet.Range("A1:" & strBorderPos & "1").Select()
 
                 With objXlsApp.Selection.Interior
-                    .Pattern = 1
-                    .PatternColorIndex = -4105
+                    .Pattern = xlSolid
+                    .PatternColorIndex = xlAutomatic
                     .Color = 16772300
                     .TintAndShade = 0.799981688894314
                     .PatternTintAndShade = 0
                 End With
 
                 With objXlsApp.Selection
-                    .HorizontalAlignment = -4108
-                    .VerticalAlignment = -4108
+                    .HorizontalAlignment = xlCenter
+                    .VerticalAlignment = xlCenter
                 End With
 
                 ' AutoFilter is applied to the selected header row A1:H1.
@@ -1128,43 +1127,41 @@ NextStep:
                 ' With no matching files lngRecC stays 1, so the border covers only the header
                 ' row.
                 objSheet.Range("A1:H" & lngRecC.ToString).Select()
-                ' Borders 7 to 12 are the left, top, bottom and right edges and the inside
-                ' vertical and horizontal lines of the selection.
-                With objXlsApp.Selection.Borders(7)
-                    .LineStyle = 1
+                With objXlsApp.Selection.Borders(xlEdgeLeft)
+                    .LineStyle = xlContinuous
                     .ColorIndex = 0
                     .TintAndShade = 0
-                    .Weight = 2
+                    .Weight = xlThin
                 End With
-                With objXlsApp.Selection.Borders(8)
-                    .LineStyle = 1
+                With objXlsApp.Selection.Borders(xlEdgeTop)
+                    .LineStyle = xlContinuous
                     .ColorIndex = 0
                     .TintAndShade = 0
-                    .Weight = 2
+                    .Weight = xlThin
                 End With
-                With objXlsApp.Selection.Borders(9)
-                    .LineStyle = 1
+                With objXlsApp.Selection.Borders(xlEdgeBottom)
+                    .LineStyle = xlContinuous
                     .ColorIndex = 0
                     .TintAndShade = 0
-                    .Weight = 2
+                    .Weight = xlThin
                 End With
-                With objXlsApp.Selection.Borders(10)
-                    .LineStyle = 1
+                With objXlsApp.Selection.Borders(xlEdgeRight)
+                    .LineStyle = xlContinuous
                     .ColorIndex = 0
                     .TintAndShade = 0
-                    .Weight = 2
+                    .Weight = xlThin
                 End With
-                With objXlsApp.Selection.Borders(11)
-                    .LineStyle = 1
+                With objXlsApp.Selection.Borders(xlInsideVertical)
+                    .LineStyle = xlContinuous
                     .ColorIndex = 0
                     .TintAndShade = 0
-                    .Weight = 2
+                    .Weight = xlThin
                 End With
-                With objXlsApp.Selection.Borders(12)
-                    .LineStyle = 1
+                With objXlsApp.Selection.Borders(xlInsideHorizontal)
+                    .LineStyle = xlContinuous
                     .ColorIndex = 0
                     .TintAndShade = 0
-                    .Weight = 2
+                    .Weight = xlThin
                 End With
 
                 ' Freezing at B2 keeps the header row and the No. column visible while scrolling.

@@ -1148,14 +1148,15 @@ Exit_lbl2:
         Dim strErr As String = ""
         Try
             With objSh.PageSetup
-                ' PageSetup margins are in points, and each entered value is multiplied by 28.8. A
-                ' top margin of 2.0 becomes 57.6 and a header position of 0.8 becomes 23.04.
-                .HeaderMargin = infInp.sgnHeader * 28.8F
-                .TopMargin = infInp.sgnTop * 28.8F
-                .FooterMargin = infInp.sgnFooter * 28.8F
-                .BottomMargin = infInp.sgnUnder * 28.8F
-                .LeftMargin = infInp.sgnLeft * 28.8F
-                .RightMargin = infInp.sgnRight * 28.8F
+                ' PageSetup margins are in points, and each entered value is multiplied by
+                ' psgn変換定数 (28.8). A top margin of 2.0 becomes 57.6 and a header position of
+                ' 0.8 becomes 23.04.
+                .HeaderMargin = infInp.sgnHeader * psgn変換定数
+                .TopMargin = infInp.sgnTop * psgn変換定数
+                .FooterMargin = infInp.sgnFooter * psgn変換定数
+                .BottomMargin = infInp.sgnUnder * psgn変換定数
+                .LeftMargin = infInp.sgnLeft * psgn変換定数
+                .RightMargin = infInp.sgnRight * psgn変換定数
             End With
         Catch ex As Exception
             strErr = "ExlSetMarginSheet で処理エラーがありました."
