@@ -22,7 +22,7 @@ Public Class frmCopyShapes
             ' Lets the form paint before the Excel load blocks the UI thread.
             Application.DoEvents()
             Call pEnabledCommandBoutton(Me, False, False, True)
-            pShowMessageLabel(Me, lblMessage, True, "準備中です...", 3)
+            pShowMessageLabel(Me, lblMessage, True, "準備中です...", MessageFlagTemp.eProcess)
             If txtFileExcel.Text.Trim.Length = 0 Then
             Else
                 Call ExlShapesList()
@@ -30,7 +30,7 @@ Public Class frmCopyShapes
         End If
         ' Runs on every path, so the commands are always re-enabled and the message hidden.
         pEnabledCommandBoutton(Me, True, False, True)
-        pShowMessageLabel(Me, lblMessage, False, "準備中です...", 3)
+        pShowMessageLabel(Me, lblMessage, False, "準備中です...", MessageFlagTemp.eProcess)
     End Sub
 
     Private Sub cmdClose_Click(sender As Object, e As EventArgs) Handles cmdClose.Click

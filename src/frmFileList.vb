@@ -50,13 +50,13 @@ Public Class frmFileList
         ' The folder and extension lists are loaded on the first show only.
         If Not mbolShown Then
             mbolShown = True
-            Call pShowMessageLabel(Me, lblMessage, True, "準備中です...", 3)
+            Call pShowMessageLabel(Me, lblMessage, True, "準備中です...", MessageFlagTemp.eProcess)
             Call pEnabledCommandBoutton(Me, False, False, True)
 
             Call GetSaveFormFolderList(eGetSave.eGet)
             Call GetSaveFormExtension(eGetSave.eGet)
         End If
-        Call pShowMessageLabel(Me, lblMessage, False, "準備中です...", 3)
+        Call pShowMessageLabel(Me, lblMessage, False, "準備中です...", MessageFlagTemp.eProcess)
         Call pEnabledCommandBoutton(Me, True, False, True)
 
     End Sub
@@ -135,7 +135,7 @@ Public Class frmFileList
         vbResult = MessageBox.Show(Me, strMsg, "確認", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
         If vbResult = vbNo Then GoTo ExitSub
 
-        Call pShowMessageLabel(Me, lblMessage, True, "処理中です...", 3)
+        Call pShowMessageLabel(Me, lblMessage, True, "処理中です...", MessageFlagTemp.eProcess)
         Call pEnabledCommandBoutton(Me, False, False, True)
         ' The stop flag is cleared before each run so an earlier stop does not end this one at
         ' once.
@@ -151,7 +151,7 @@ Public Class frmFileList
 ExitSub:
         cmdStop.Visible = False
         mbolStop = False
-        Call pShowMessageLabel(Me, lblMessage, False, "準備中です...", 3)
+        Call pShowMessageLabel(Me, lblMessage, False, "準備中です...", MessageFlagTemp.eProcess)
         Call pEnabledCommandBoutton(Me, True, False, True)
         lstFolder.Focus()
         Application.DoEvents()
@@ -286,14 +286,14 @@ NextStep1:
 
         If txtFolderCurr.Text.Trim.Length = 0 Then GoTo ExitSub
 
-        Call pShowMessageLabel(Me, lblMessage, True, "保存中です...", 3)
+        Call pShowMessageLabel(Me, lblMessage, True, "保存中です...", MessageFlagTemp.eProcess)
         Call pEnabledCommandBoutton(Me, False, False, True)
 
         Call GetSaveFolderSetting(eGetSave.eSave, lstFolder.Text)
 
 
 ExitSub:
-        Call pShowMessageLabel(Me, lblMessage, False, "準備中です...", 3)
+        Call pShowMessageLabel(Me, lblMessage, False, "準備中です...", MessageFlagTemp.eProcess)
         Call pEnabledCommandBoutton(Me, True, False, True)
         mbolEvents = False
     End Sub
@@ -342,7 +342,7 @@ ExitSub:
         If lstFolder.Items.Count = 0 Then GoTo ExitSub
         If lstFolder.SelectedIndex = -1 Then GoTo ExitSub
 
-        Call pShowMessageLabel(Me, lblMessage, True, "読み込みです...", 3)
+        Call pShowMessageLabel(Me, lblMessage, True, "読み込みです...", MessageFlagTemp.eProcess)
         Call pEnabledCommandBoutton(Me, False, False, True)
         txtFolderCurr.Text = lstFolder.Text
         ' Redraw is off while the checkboxes and extension checks are rewritten, then restored at
@@ -354,7 +354,7 @@ ExitSub:
 
 ExitSub:
         Call pControlRedrawOn(Me)
-        Call pShowMessageLabel(Me, lblMessage, False, "準備中です...", 3)
+        Call pShowMessageLabel(Me, lblMessage, False, "準備中です...", MessageFlagTemp.eProcess)
         Call pEnabledCommandBoutton(Me, True, False, True)
         mbolReadFolderSetting = False
     End Sub

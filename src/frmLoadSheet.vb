@@ -50,12 +50,12 @@ Public Class frmLoadSheet
 
             ' Buttons are disabled before the Excel load so no click lands while it runs.
             Call basCommForm.pEnabledCommandBoutton(Me, False, False, True)
-            Call basCommForm.pShowMessageLabel(Me, lblMessage, True, "準備中です...", 3)
+            Call basCommForm.pShowMessageLabel(Me, lblMessage, True, "準備中です...", MessageFlagTemp.eProcess)
             Call ExlLoadSheetList()
 
         End If
         Call basCommForm.pEnabledCommandBoutton(Me, True, False, True)
-        Call basCommForm.pShowMessageLabel(Me, lblMessage, False, "準備中です...", 3)
+        Call basCommForm.pShowMessageLabel(Me, lblMessage, False, "準備中です...", MessageFlagTemp.eProcess)
 
 
 
@@ -130,12 +130,12 @@ Public Class frmLoadSheet
         mbolEvents = True
 
         Call basCommForm.pEnabledCommandBoutton(Me, False, False, True)
-        Call basCommForm.pShowMessageLabel(Me, lblMessage, True, "読込み中です...", 3)
+        Call basCommForm.pShowMessageLabel(Me, lblMessage, True, "読込み中です...", MessageFlagTemp.eProcess)
 
         Call ExlLoadSheetList()
 
         Call basCommForm.pEnabledCommandBoutton(Me, True, False, True)
-        Call basCommForm.pShowMessageLabel(Me, lblMessage, False, "準備中です...", 3)
+        Call basCommForm.pShowMessageLabel(Me, lblMessage, False, "準備中です...", MessageFlagTemp.eProcess)
 
         mbolEvents = False
     End Sub
@@ -147,7 +147,7 @@ Public Class frmLoadSheet
         mbolEvents = True
 
         Call basCommForm.pEnabledCommandBoutton(Me, False, False, True)
-        Call basCommForm.pShowMessageLabel(Me, lblMessage, True, "チェック中です...", 3)
+        Call basCommForm.pShowMessageLabel(Me, lblMessage, True, "チェック中です...", MessageFlagTemp.eProcess)
         ' When the check fails, nothing is written. The jump still passes through the exit label,
         ' which restores the buttons and the busy flag.
         pRetVal = ChkForm()
@@ -155,7 +155,7 @@ Public Class frmLoadSheet
             GoTo Exit_cmdSave_Click
         End If
 
-        Call basCommForm.pShowMessageLabel(Me, lblMessage, True, "保存中です...", 3)
+        Call basCommForm.pShowMessageLabel(Me, lblMessage, True, "保存中です...", MessageFlagTemp.eProcess)
 
         ' 一覧内容を Benry設定.tsvファイル に保存
         pRetVal = SaveGridRows()
@@ -163,7 +163,7 @@ Public Class frmLoadSheet
 ' Both the saved path and the rejected path arrive here.
 Exit_cmdSave_Click:
         Call basCommForm.pEnabledCommandBoutton(Me, True, False, True)
-        Call basCommForm.pShowMessageLabel(Me, lblMessage, False, "準備中です...", 3)
+        Call basCommForm.pShowMessageLabel(Me, lblMessage, False, "準備中です...", MessageFlagTemp.eProcess)
 
         mbolEvents = False
 

@@ -58,7 +58,7 @@ Public Class frmSetting
             Me.mbolShown = True
             ' Lets the form paint before the settings load.
             Application.DoEvents()                              '強制イベント
-            Call basCommForm.pShowMessageLabel(Me, lblMessage, True, "準備中です...", 3)
+            Call basCommForm.pShowMessageLabel(Me, lblMessage, True, "準備中です...", MessageFlagTemp.eProcess)
             Call basCommForm.pControlRedrawOff(Me)              '再描画しない
             pRetVal = basBenry.pGetSaveSetting(basComm.eGetSave.eGet, basBenry.piSt)
             ' If loading fails, company name is blank and user name comes from pGetUserName. The
@@ -91,7 +91,7 @@ Public Class frmSetting
             Application.DoEvents()                      '強制イベント
         End If
         Call basCommForm.pControlRedrawOn(Me)           '再描画をする
-        Call basCommForm.pShowMessageLabel(Me, lblMessage, False, "準備中です...", 3)
+        Call basCommForm.pShowMessageLabel(Me, lblMessage, False, "準備中です...", MessageFlagTemp.eProcess)
     End Sub
     ''' <summary>
     ''' Form_KeyDown
@@ -199,7 +199,7 @@ Public Class frmSetting
         Dim piSt As New basBenry.pinfSetting
 
         '*** 画面ロックする
-        Call basCommForm.pShowMessageLabel(Me, lblMessage, True, "チェック中です...", 3)
+        Call basCommForm.pShowMessageLabel(Me, lblMessage, True, "チェック中です...", MessageFlagTemp.eProcess)
 
         ' ChkForm shows its own message on failure.
         pRetVal = ChkForm(piSt)
@@ -207,7 +207,7 @@ Public Class frmSetting
             GoTo GoExit
         End If
 
-        Call basCommForm.pShowMessageLabel(Me, lblMessage, True, "保存中です...", 3)
+        Call basCommForm.pShowMessageLabel(Me, lblMessage, True, "保存中です...", MessageFlagTemp.eProcess)
 
         pRetVal = basBenry.pGetSaveSetting(basComm.eGetSave.eSave, piSt)
         If pRetVal = basComm.eRetCode.failed Then
@@ -221,7 +221,7 @@ Public Class frmSetting
         Me.Close()
 
 GoExit:
-        Call basCommForm.pShowMessageLabel(Me, lblMessage, False, "準備中です...", 3)
+        Call basCommForm.pShowMessageLabel(Me, lblMessage, False, "準備中です...", MessageFlagTemp.eProcess)
         Me.mbolEvents = False
     End Sub
     ''' <summary>

@@ -147,7 +147,7 @@ Public Class frmSheetPrint
 
         ReDim strSheetErrorNameAll(0)
 
-        pShowMessageLabel(Me, lblMessage, True, "印刷中です...", 3)
+        pShowMessageLabel(Me, lblMessage, True, "印刷中です...", MessageFlagTemp.eProcess)
         pEnabledCommandBoutton(Me, False, False, True)
 
         Try
@@ -191,7 +191,7 @@ Public Class frmSheetPrint
 
         ' This runs even when printing fails, because the Try above catches every exception, so
         ' the buttons always come back.
-        pShowMessageLabel(Me, lblMessage, False, "印刷中です...", 3)
+        pShowMessageLabel(Me, lblMessage, False, "印刷中です...", MessageFlagTemp.eProcess)
         pEnabledCommandBoutton(Me, True, False, True)
 
     End Sub
@@ -216,7 +216,7 @@ Public Class frmSheetPrint
         ReDim strSheetErrorNameAll(0)
         ReDim strSheetSelectNameRow(0)
 
-        pShowMessageLabel(Me, lblMessage, True, "印刷中です...", 3)
+        pShowMessageLabel(Me, lblMessage, True, "印刷中です...", MessageFlagTemp.eProcess)
         pEnabledCommandBoutton(Me, False, False, True)
 
         Try
@@ -254,7 +254,7 @@ Public Class frmSheetPrint
             MessageBox.Show(Me, String.Join(vbCrLf, strSheetErrorNameAll), "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End If
 
-        pShowMessageLabel(Me, lblMessage, False, "印刷中です...", 3)
+        pShowMessageLabel(Me, lblMessage, False, "印刷中です...", MessageFlagTemp.eProcess)
         pEnabledCommandBoutton(Me, True, False, True)
 
 
