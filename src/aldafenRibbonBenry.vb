@@ -516,22 +516,22 @@ Public Class aldafenRibbonBenry
 
         strFontName = strFontName & "," & strFontBold
 
-        If infPs.strTopL = "文字 : 作成日/変更日" Then
+        If infPs.strTopL = pMSG_UPDATE_DATE Then
             objWk = objSh.PageSetup.LeftHeader
 
-        ElseIf infPs.strTopC = "文字 : 作成日/変更日" Then
+        ElseIf infPs.strTopC = pMSG_UPDATE_DATE Then
             objWk = objSh.PageSetup.CenterHeader
 
-        ElseIf infPs.strTopR = "文字 : 作成日/変更日" Then
+        ElseIf infPs.strTopR = pMSG_UPDATE_DATE Then
             objWk = objSh.PageSetup.RightHeader
 
-        ElseIf infPs.strLowL = "文字 : 作成日/変更日" Then
+        ElseIf infPs.strLowL = pMSG_UPDATE_DATE Then
             objWk = objSh.PageSetup.LeftFooter
 
-        ElseIf infPs.strLowC = "文字 : 作成日/変更日" Then
+        ElseIf infPs.strLowC = pMSG_UPDATE_DATE Then
             objWk = objSh.PageSetup.CenterFooter
 
-        ElseIf infPs.strLowR = "文字 : 作成日/変更日" Then
+        ElseIf infPs.strLowR = pMSG_UPDATE_DATE Then
             objWk = objSh.PageSetup.RightFooter
 
         End If
@@ -540,10 +540,10 @@ Public Class aldafenRibbonBenry
             strAll = pIn2String(objWk.ToString, False, "", False)
             ' The slot text must hold both labels and a line feed; any other text is left as it
             ' is.
-            If strAll.IndexOf("作成日:") = -1 Then
+            If strAll.IndexOf(pMSG_作成日) = -1 Then
                 Return
             End If
-            If strAll.IndexOf("変更日:") = -1 Then
+            If strAll.IndexOf(pMSG_変更日) = -1 Then
                 Return
             End If
             If strAll.IndexOf(vbLf) = -1 Then
@@ -554,11 +554,11 @@ Public Class aldafenRibbonBenry
             strSplit = strAll.Split(CChar(vbLf))
             ' Only the second line is read. The rewrite keeps the trimmed first line plus a new
             ' second line, so any third or later line is dropped.
-            If strSplit(1).Trim.IndexOf("変更日:") = -1 Then
+            If strSplit(1).Trim.IndexOf(pMSG_変更日) = -1 Then
                 Return
             End If
             '最後を置き換え-数字
-            strHenkouNo = strSplit(1).Replace("変更日:", "")
+            strHenkouNo = strSplit(1).Replace(pMSG_変更日, "")
             ' Example: the second line "変更日:yyyy/MM/dd   (3)" becomes "yyyy/MM/dd   (3)" after the
             ' replace. InStr finds "(" at 14, so intInStr is 13 and the substring "(3)" reduces to
             ' "3". With no "(", or "(" as the first character (giving 0), the counter is taken as
@@ -576,22 +576,22 @@ Public Class aldafenRibbonBenry
             ' counter becomes "(2)".
             strHenkouNo = (pIn2Number(strHenkouNo) + 1).ToString
             '作成日をいれれば変更された
-            strHenkouNo = strSplit(0).Trim & vbLf & "変更日:" & strCmDtYMDs _
+            strHenkouNo = strSplit(0).Trim & vbLf & pMSG_変更日 & strCmDtYMDs _
                         & "   (" & strHenkouNo & ")"
 
             ' The first line, including any leading font code, is carried over; only the change
             ' date and counter are replaced.
-            If infPs.strTopL = "文字 : 作成日/変更日" Then
+            If infPs.strTopL = pMSG_UPDATE_DATE Then
                 objSh.PageSetup.LeftHeader = strHenkouNo
-            ElseIf infPs.strTopC = "文字 : 作成日/変更日" Then
+            ElseIf infPs.strTopC = pMSG_UPDATE_DATE Then
                 objSh.PageSetup.CenterHeader = strHenkouNo
-            ElseIf infPs.strTopR = "文字 : 作成日/変更日" Then
+            ElseIf infPs.strTopR = pMSG_UPDATE_DATE Then
                 objSh.PageSetup.RightHeader = strHenkouNo
-            ElseIf infPs.strLowL = "文字 : 作成日/変更日" Then
+            ElseIf infPs.strLowL = pMSG_UPDATE_DATE Then
                 objSh.PageSetup.LeftFooter = strHenkouNo
-            ElseIf infPs.strLowC = "文字 : 作成日/変更日" Then
+            ElseIf infPs.strLowC = pMSG_UPDATE_DATE Then
                 objSh.PageSetup.CenterFooter = strHenkouNo
-            ElseIf infPs.strLowR = "文字 : 作成日/変更日" Then
+            ElseIf infPs.strLowR = pMSG_UPDATE_DATE Then
                 objSh.PageSetup.RightFooter = strHenkouNo
             End If
 

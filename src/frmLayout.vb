@@ -26,7 +26,7 @@ Public Class frmLayout
     Private Const mFORM_W As Integer = 707
     Private Const mFORM_H As Integer = 401
     ''' <summary>
-    ''' Holds "ComboBox", "TextBox" or empty, naming the control group that last took focus.
+    ''' Holds pMSG_COMBO_BOX, pMSG_TEXT_BOX or empty, naming the control group that last took focus.
     ''' </summary>
     Dim mstrCurrControl As String = ""
     Private Sub frmLayout_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
@@ -588,9 +588,9 @@ Exit_lbl:
         '------------------------------------------------------------------------------------------------------------------------
         '(o) counter      :なし
         '------------------------------------------------------------------------------------------------------------------------
-        cmbTopL.Text = "<設定なし>(空白)"
-        cmbTopC.Text = "<設定なし>(空白)"
-        cmbTopR.Text = "<設定なし>(空白)"
+        cmbTopL.Text = pMSG_NON
+        cmbTopC.Text = pMSG_NON
+        cmbTopR.Text = pMSG_NON
         '
         cmbTopL.Focus()
         '
@@ -604,9 +604,9 @@ Exit_lbl:
         '------------------------------------------------------------------------------------------------------------------------
         '(o) counter      :なし
         '------------------------------------------------------------------------------------------------------------------------
-        cmbLowL.Text = "<設定なし>(空白)"
-        cmbLowC.Text = "<設定なし>(空白)"
-        cmbLowR.Text = "<設定なし>(空白)"
+        cmbLowL.Text = pMSG_NON
+        cmbLowC.Text = pMSG_NON
+        cmbLowR.Text = pMSG_NON
         '
         cmbLowL.Focus()
         '
@@ -620,7 +620,7 @@ Exit_lbl:
         '------------------------------------------------------------------------------------------------------------------------
         '(o) counter      :なし
         '------------------------------------------------------------------------------------------------------------------------
-        cmbTopL.Text = "<設定なし>(空白)"
+        cmbTopL.Text = pMSG_NON
         cmbTopL.Focus()
         '
     End Sub
@@ -633,7 +633,7 @@ Exit_lbl:
         '------------------------------------------------------------------------------------------------------------------------
         '(o) counter      :なし
         '------------------------------------------------------------------------------------------------------------------------
-        cmbTopC.Text = "<設定なし>(空白)"
+        cmbTopC.Text = pMSG_NON
         cmbTopC.Focus()
         '
     End Sub
@@ -646,7 +646,7 @@ Exit_lbl:
         '------------------------------------------------------------------------------------------------------------------------
         '(o) counter      :なし
         '------------------------------------------------------------------------------------------------------------------------
-        cmbTopR.Text = "<設定なし>(空白)"
+        cmbTopR.Text = pMSG_NON
         cmbTopR.Focus()
         '
     End Sub
@@ -659,7 +659,7 @@ Exit_lbl:
         '------------------------------------------------------------------------------------------------------------------------
         '(o) counter      :なし
         '------------------------------------------------------------------------------------------------------------------------
-        cmbLowL.Text = "<設定なし>(空白)"
+        cmbLowL.Text = pMSG_NON
         cmbLowL.Focus()
         '
     End Sub
@@ -672,7 +672,7 @@ Exit_lbl:
         '------------------------------------------------------------------------------------------------------------------------
         '(o) counter      :なし
         '------------------------------------------------------------------------------------------------------------------------
-        cmbLowC.Text = "<設定なし>(空白)"
+        cmbLowC.Text = pMSG_NON
         cmbLowC.Focus()
         '
     End Sub
@@ -685,7 +685,7 @@ Exit_lbl:
         '------------------------------------------------------------------------------------------------------------------------
         '(o) counter      :なし
         '------------------------------------------------------------------------------------------------------------------------
-        cmbLowR.Text = "<設定なし>(空白)"
+        cmbLowR.Text = pMSG_NON
         cmbLowR.Focus()
         '
     End Sub
@@ -762,11 +762,11 @@ Exit_lbl:
         If mbolShown = False Then Exit Sub
         '
         ' 同じコントロールならば
-        If mstrCurrControl = "ComboBox" Then
+        If mstrCurrControl = pMSG_COMBO_BOX Then
             ' 何もしない
         Else
             ' 違うコントロールなら、タブストップのオンオフ
-            mstrCurrControl = "ComboBox"
+            mstrCurrControl = pMSG_COMBO_BOX
             ' Nothing happens until the first Shown has run. When a combo takes focus, the six
             ' margin boxes leave the tab order so Enter skips them. mstrCurrControl remembers the
             ' group entered last, so the flags are rewritten only on a switch.
@@ -791,11 +791,11 @@ Exit_lbl:
         If mbolShown = False Then Exit Sub
         '
         ' 同じコントロールならば
-        If mstrCurrControl = "TextBox" Then
+        If mstrCurrControl = pMSG_TEXT_BOX Then
             ' 何もしない
         Else
             ' 違うコントロールなら、タブストップのオンオフ
-            mstrCurrControl = "TextBox"
+            mstrCurrControl = pMSG_TEXT_BOX
             ' Entering any margin box puts all six back into the tab order.
             txtHeader.TabStop = True
             txtTop.TabStop = True
@@ -829,13 +829,13 @@ Exit_lbl:
             txtRight.Text = "0.5"
             txtLeft.Text = "0.5"
             chkPaperA4.Checked = True
-            cmbTopL.Text = "<設定なし>(空白)"
-            cmbTopC.Text = "<設定なし>(空白)"
-            cmbTopR.Text = "<設定なし>(空白)"
-            cmbLowL.Text = "<設定なし>(空白)"
-            cmbLowC.Text = "<設定なし>(空白)"
-            cmbLowR.Text = "<設定なし>(空白)"
-            cmbPageFormat.Text = "? / ?"
+            cmbTopL.Text = pMSG_NON
+            cmbTopC.Text = pMSG_NON
+            cmbTopR.Text = pMSG_NON
+            cmbLowL.Text = pMSG_NON
+            cmbLowC.Text = pMSG_NON
+            cmbLowR.Text = pMSG_NON
+            cmbPageFormat.Text = pMSG_PAGE_FORMAT_TOTAL
             cmbLogoPar.Text = "100"
         Else
             txtHeader.Text = infPs.sgnHeader.ToString
@@ -846,15 +846,15 @@ Exit_lbl:
             txtLeft.Text = infPs.sgnLeft.ToString
             chkPaperA4.Checked = infPs.bolPaperA4
             '
-            If infPs.strTopL.Length = 0 Then infPs.strTopL = "<設定なし>(空白)"
-            If infPs.strTopC.Length = 0 Then infPs.strTopC = "<設定なし>(空白)"
-            If infPs.strTopR.Length = 0 Then infPs.strTopR = "<設定なし>(空白)"
+            If infPs.strTopL.Length = 0 Then infPs.strTopL = pMSG_NON
+            If infPs.strTopC.Length = 0 Then infPs.strTopC = pMSG_NON
+            If infPs.strTopR.Length = 0 Then infPs.strTopR = pMSG_NON
             '
-            If infPs.strLowL.Length = 0 Then infPs.strLowL = "<設定なし>(空白)"
-            If infPs.strLowC.Length = 0 Then infPs.strLowC = "<設定なし>(空白)"
-            If infPs.strLowR.Length = 0 Then infPs.strLowR = "<設定なし>(空白)"
+            If infPs.strLowL.Length = 0 Then infPs.strLowL = pMSG_NON
+            If infPs.strLowC.Length = 0 Then infPs.strLowC = pMSG_NON
+            If infPs.strLowR.Length = 0 Then infPs.strLowR = pMSG_NON
             '
-            If infPs.strPageFormat.Length = 0 Then infPs.strPageFormat = "? / ?"
+            If infPs.strPageFormat.Length = 0 Then infPs.strPageFormat = pMSG_PAGE_FORMAT_TOTAL
             '
             cmbTopL.Text = infPs.strTopL
             cmbTopC.Text = infPs.strTopC
@@ -964,61 +964,61 @@ Exit_lbl:
             If bolHeaderFooter = True Then
                 ' ヘッダーフッダーチェックしている場合
                 ' ロゴ位置情報の取得
-                If rInp.strTopL = "文字 : ページ番号" Then
+                If rInp.strTopL = pMSG_PAGENO Then
                     ' Each position adds to at most one counter. Page number and file name are
                     ' counted separately for header and footer. The logo counter is shared, which
                     ' limits the logo to one place across all six positions.
                     intCntTop += 1
-                ElseIf rInp.strTopL = "文字 : ファイル名" Then
+                ElseIf rInp.strTopL = pMSG_FILE_NAME Then
                     intCntTopFileName += 1
-                ElseIf rInp.strTopL = "図形 : 会社ロゴ" Then
+                ElseIf rInp.strTopL = pMSG_COMPANY_LOGO Then
                     intCntLogo += 1
                 End If
-                If rInp.strTopC = "文字 : ページ番号" Then
+                If rInp.strTopC = pMSG_PAGENO Then
                     intCntTop += 1
-                ElseIf rInp.strTopC = "文字 : ファイル名" Then
+                ElseIf rInp.strTopC = pMSG_FILE_NAME Then
                     intCntTopFileName += 1
-                ElseIf rInp.strTopC = "図形 : 会社ロゴ" Then
+                ElseIf rInp.strTopC = pMSG_COMPANY_LOGO Then
                     intCntLogo += 1
                 End If
-                If rInp.strTopR = "文字 : ページ番号" Then
+                If rInp.strTopR = pMSG_PAGENO Then
                     intCntTop += 1
-                ElseIf rInp.strTopR = "文字 : ファイル名" Then
+                ElseIf rInp.strTopR = pMSG_FILE_NAME Then
                     intCntTopFileName += 1
-                ElseIf rInp.strTopR = "図形 : 会社ロゴ" Then
+                ElseIf rInp.strTopR = pMSG_COMPANY_LOGO Then
                     intCntLogo += 1
                 End If
                 '
-                If rInp.strLowL = "文字 : ページ番号" Then
+                If rInp.strLowL = pMSG_PAGENO Then
                     intCntLow += 1
-                ElseIf rInp.strLowL = "文字 : ファイル名" Then
+                ElseIf rInp.strLowL = pMSG_FILE_NAME Then
                     intCntLowFileName += 1
-                ElseIf rInp.strLowL = "図形 : 会社ロゴ" Then
+                ElseIf rInp.strLowL = pMSG_COMPANY_LOGO Then
                     intCntLogo += 1
                 End If
-                If rInp.strLowC = "文字 : ページ番号" Then
+                If rInp.strLowC = pMSG_PAGENO Then
                     intCntLow += 1
-                ElseIf rInp.strLowC = "文字 : ファイル名" Then
+                ElseIf rInp.strLowC = pMSG_FILE_NAME Then
                     intCntLowFileName += 1
-                ElseIf rInp.strLowC = "図形 : 会社ロゴ" Then
+                ElseIf rInp.strLowC = pMSG_COMPANY_LOGO Then
                     intCntLogo += 1
                 End If
-                If rInp.strLowR = "文字 : ページ番号" Then
+                If rInp.strLowR = pMSG_PAGENO Then
                     intCntLow += 1
-                ElseIf rInp.strLowR = "文字 : ファイル名" Then
+                ElseIf rInp.strLowR = pMSG_FILE_NAME Then
                     intCntLowFileName += 1
-                ElseIf rInp.strLowR = "図形 : 会社ロゴ" Then
+                ElseIf rInp.strLowR = pMSG_COMPANY_LOGO Then
                     intCntLogo += 1
                 End If
                 '
                 If intCntTop > 1 Then
-                    strErr = "ヘッダーに[ " + "文字 : ページ番号".Replace(vbCrLf, "") + " ]が複数設定されています."
+                    strErr = "ヘッダーに[ " + pMSG_PAGENO.Replace(vbCrLf, "") + " ]が複数設定されています."
                 ElseIf intCntTopFileName > 1 Then
-                    strErr = "ヘッダーに[ " + "文字 : ファイル名".Replace(vbCrLf, "") + " ]が複数設定されています."
+                    strErr = "ヘッダーに[ " + pMSG_FILE_NAME.Replace(vbCrLf, "") + " ]が複数設定されています."
                 ElseIf intCntLow > 1 Then
-                    strErr = "フッターに[ " + "文字 : ページ番号".Replace(vbCrLf, "") + " ]が複数設定されています."
+                    strErr = "フッターに[ " + pMSG_PAGENO.Replace(vbCrLf, "") + " ]が複数設定されています."
                 ElseIf intCntLowFileName > 1 Then
-                    strErr = "フッターに[ " + "文字 : ファイル名".Replace(vbCrLf, "") + " ]が複数設定されています."
+                    strErr = "フッターに[ " + pMSG_FILE_NAME.Replace(vbCrLf, "") + " ]が複数設定されています."
                 ElseIf intCntLogo > 1 Then
                     strErr = "会社ロゴが複数設定されています."
                 ElseIf rInp.strFileLogo.Length > 0 Then
@@ -1403,26 +1403,25 @@ Exit_lbl2:
 
     ''' <summary>
     ''' The twelve entries here are the only choices the six position combos start with, and the
-    ''' other five get them in the same order. ChkForm matches the exact texts "文字 : ページ番号", "文字 :
-    ''' ファイル名" and "図形 : 会社ロゴ". Saved settings and history lines store the text itself, so renaming
-    ''' an entry here means changing those checks too, and text saved earlier will no longer match
-    ''' an item.
+    ''' other five get them in the same order. ChkForm matches pMSG_PAGENO, pMSG_FILE_NAME and
+    ''' pMSG_COMPANY_LOGO. Saved settings and history lines store the text itself, so text saved
+    ''' earlier no longer matches an item once a label's text changes.
     ''' </summary>
     Private Sub SetComboBox()
         Dim intCnt As Integer = 0
 
-        cmbTopL.Items.Add("<設定なし>(空白)")
-        cmbTopL.Items.Add("文字 : 設定.会社名")
-        cmbTopL.Items.Add("図形 : 会社ロゴ")
-        cmbTopL.Items.Add("文字 : 設定.ユーザー名")
-        cmbTopL.Items.Add("文字 : シート名")
-        cmbTopL.Items.Add("文字 : ページ番号")
-        cmbTopL.Items.Add("文字 : ファイル名")
-        cmbTopL.Items.Add("文字 : 作成日")
-        cmbTopL.Items.Add("文字 : 作成日/変更日")
-        cmbTopL.Items.Add("文字 : 署名")
-        cmbTopL.Items.Add("文字 : (Confidential)")
-        cmbTopL.Items.Add("文字 : [社外秘(公開不可)]")
+        cmbTopL.Items.Add(pMSG_NON)
+        cmbTopL.Items.Add(pMSG_COMPANY_NAME)
+        cmbTopL.Items.Add(pMSG_COMPANY_LOGO)
+        cmbTopL.Items.Add(pMSG_USER_NAME)
+        cmbTopL.Items.Add(pMSG_SHEET_NAME)
+        cmbTopL.Items.Add(pMSG_PAGENO)
+        cmbTopL.Items.Add(pMSG_FILE_NAME)
+        cmbTopL.Items.Add(pMSG_CREATE_DATE)
+        cmbTopL.Items.Add(pMSG_UPDATE_DATE)
+        cmbTopL.Items.Add(pMSG_SIGNATURE)
+        cmbTopL.Items.Add(pMSG_CONDIDENTIAL)
+        cmbTopL.Items.Add(pMSG_社外秘)
 
         For intCnt = 0 To cmbTopL.Items.Count - 1
             cmbTopC.Items.Add(cmbTopL.Items(intCnt))
@@ -1432,8 +1431,8 @@ Exit_lbl2:
             cmbLowL.Items.Add(cmbTopL.Items(intCnt))
         Next
         '
-        cmbPageFormat.Items.Add("?")
-        cmbPageFormat.Items.Add("? / ?")
+        cmbPageFormat.Items.Add(pMSG_PAGE_FORMAT_CURR)
+        cmbPageFormat.Items.Add(pMSG_PAGE_FORMAT_TOTAL)
         ' Index 1 is "? / ?", the default page format.
         cmbPageFormat.SelectedIndex = 1
         '
