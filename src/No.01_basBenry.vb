@@ -124,7 +124,6 @@ Module basBenry
     ''' </summary>
     Public Function pGetSaveSetting(bolGet As eGetSave, ByRef rist As pinfSetting) As eRetCode
         Dim iRet As eRetCode = eRetCode.failed
-        Dim strBufFile As String
         Dim strFolder As String = pGetSettingFolder()
         Dim strFileSetting As String
         Dim strBuf As String
@@ -280,7 +279,6 @@ Module basBenry
     ''' </summary>
     Public Function pGetSaveSettingTemplateFile(bolGet As basComm.eGetSave, ByRef rTemplateFile As String) As eRetCode
         Dim iRet As eRetCode = eRetCode.failed
-        Dim strBufFile As String
         Dim strFolder As String = pGetSettingFolder()
         Dim strFileSetting As String
         Dim strBuf As String
@@ -370,7 +368,6 @@ Module basBenry
     ''' </summary>
     Public Function pGetSaveSettingFileLogo(bolGet As basComm.eGetSave, ByRef strInOutFileLogo As String) As eRetCode
         Dim iRet As eRetCode = eRetCode.failed
-        Dim strBufFile As String
         Dim strFolder As String = pGetSettingFolder()
         Dim strFileSetting As String
         Dim strBuf As String
@@ -506,7 +503,6 @@ Module basBenry
     ''' </summary>
     Public Function pGetSaveSettingLayout(bolGet As basComm.eGetSave, ByRef rPs As pinfSettingLayout) As eRetCode
         Dim iRet As eRetCode = eRetCode.failed
-        Dim strBufFile As String
         Dim strFolder As String = pGetSettingFolder()
         Dim strFileSetting As String
         Dim strBuf As String
@@ -687,7 +683,6 @@ Module basBenry
         Dim strOut As String = strIn
         Dim sDateFull As String = Format(Now, "yyyy/MM/dd HH:mm")
         Dim sDate As String = Format(Now, "yyyy/MM/dd")
-        Dim buf As String
         Try
             ' The layout file stores these display labels, not the resolved text, so changing any
             ' pMSG_ label string makes saved TOP_/LOW_ values stop matching. Unknown strings fall
@@ -749,7 +744,6 @@ Module basBenry
         ' Only the resolved strings are kept here.
         Dim rPs As New pinfSettingLayout
         Dim objA As Excel.Application = Globals.ThisAddIn.Application
-        Dim objBk As Excel.Workbook = Globals.ThisAddIn.Application.ActiveWorkbook
         Dim objG As Excel.Graphic = Nothing
         Dim strFont As String = piSt.strFontName
         Dim strFontW As String = piSt.strFontBold
@@ -817,7 +811,6 @@ Module basBenry
                     objG = objSh.PageSetup.CenterHeaderPicture
                     objG.Filename = infInp.strFileLogo
                     objG.CropRight = 0
-                    objG.ToString()
                     .CenterHeader = "&G" ' 図の名前を入れる。 NAME: &G
                     If intLogoPar < 1.0 Then
                         objG.Height = objG.Height * intLogoPar

@@ -1,8 +1,6 @@
 Imports Microsoft.Office.Tools.Ribbon
 Imports Microsoft.Office.Interop
 Imports solriZo.basBenry.pinfSettingLayout
-Imports solriZo.basBenry.piSt
-Imports solriZo.basBenry.pinfR
 Imports solriZo.basBenry.pinfGridRow
 
 Public Class aldafenRibbonBenry
@@ -127,7 +125,6 @@ Public Class aldafenRibbonBenry
         Dim strMsg As String = "行高さの設定をしてください." & vbCrLf & " 2 ～ 9 の範囲で設定可能です."
 
         Dim inf As pinfWH = pGetPrimaryScreenWH()
-        Dim sngWk As Single
         Dim intH As Integer = CInt(inf.h / 2)
         Dim intW As Integer = CInt(inf.w / 2)
         Dim strWk As String
@@ -137,8 +134,7 @@ Public Class aldafenRibbonBenry
         ' screen's width and height.
         strWk = InputBox(strMsg, "行高さ(余白)設定", piSt.sgnRowH, intW, intH)
 
-        sngWk = pIn2Number(strWk)
-        sngTargetH = CSng(sngWk)
+        sngTargetH = pIn2Number(strWk)
         If sngTargetH < 2 Then
             strMsg = "行高さは、2～9で。"
             strMsg += vbCrLf & " 入力値は、" & sngTargetH.ToString()
@@ -201,9 +197,6 @@ Public Class aldafenRibbonBenry
     End Sub
 
     Private Sub mnuSheetLast_Click(sender As Object, e As RibbonControlEventArgs) Handles mnuSheetLast.Click
-        Dim objSh As Microsoft.Office.Interop.Excel.Worksheet
-
-        objSh = Globals.ThisAddIn.Application.ActiveSheet
         ExlSheetLast()
     End Sub
 
@@ -912,13 +905,6 @@ Public Class aldafenRibbonBenry
 
         strMsg = "終了しました."
         MsgBox(strMsg, MsgBoxStyle.Information, "確認")
-
-        Try
-
-
-        Catch ex As Exception
-            Return
-        End Try
 
     End Sub
 

@@ -46,7 +46,6 @@ Public Class frmFileList
     End Sub
 
     Private Sub frmFileList_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
-        Dim i As Integer
         ' The folder and extension lists are loaded on the first show only.
         If Not mbolShown Then
             mbolShown = True
@@ -273,8 +272,6 @@ NextStep1:
 
     Private Sub cmdSave_Click(sender As Object, e As EventArgs) Handles cmdSave.Click
         Dim strMsg As String
-        Dim vbResult As MsgBoxResult
-        Dim strFolder As String
 
         If mbolEvents Then Exit Sub
         mbolEvents = True
@@ -598,7 +595,6 @@ ExitSub:
 
         Dim strBuffer As String = ""
         Dim intPostNo As Integer = 0
-        Dim snum As Double = 0.0#
         Dim strItemName As String
         Dim strValue As String = ""
         Dim snumValue As Double = 0.0#
@@ -756,7 +752,6 @@ ExitSub:
         Dim strBuff As String = ""
 
         Dim strPathFile As String = ""
-        Dim sbuff As String = ""
 
         Dim arrBuff() As String = Nothing
         Dim intLoop As Integer = 0
@@ -887,8 +882,6 @@ Exit_Sub:
     Private Sub SerchFolder(ByVal strFolder As String)
         Dim strMsg As String = ""
 
-        Dim strPrevTimeFrom As String = txtPrevTimeFrom.Text.Trim
-        Dim strPrevTimeTo As String = txtPrevTimeTo.Text.Trim
 
         Dim intLoop As Integer = 0
         Dim bolExtension As Boolean = chkExtension.Checked

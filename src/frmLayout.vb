@@ -148,7 +148,7 @@ Public Class frmLayout
         '
         pShowMessageLabel(Me, lblMessage, True, "印刷設定中です...", MessageFlagTemp.eProcess)
         '
-        Dim objSh As Excel.Worksheet = CType(Globals.ThisAddIn.Application.ActiveSheet, Excel.Worksheet)
+        Dim objSh As Excel.Worksheet = Globals.ThisAddIn.Application.ActiveSheet
         ' Only the active sheet gets the margins here. Paper size and page fitting are left alone.
         ExlSetMarginSheet(objSh, inf)
         '
@@ -217,7 +217,7 @@ Exit_lbl:
         '
         pShowMessageLabel(Me, lblMessage, True, "印刷設定中です...", MessageFlagTemp.eProcess)
         '
-        Dim objSh As Excel.Worksheet = CType(Globals.ThisAddIn.Application.ActiveSheet, Excel.Worksheet)
+        Dim objSh As Excel.Worksheet = Globals.ThisAddIn.Application.ActiveSheet
         ' Only paper size, landscape and one-page fit are changed. Margins are not applied by this
         ' button.
         ExlSetPageSettingSheet(objSh, chkPaperA4.Checked)
@@ -294,7 +294,7 @@ Exit_lbl:
         End If
         pRetVal = pGetSaveSettingFileLogo(eGetSave.eSave, infInp.strFileLogo)
         '
-        Dim objSh As Excel.Worksheet = CType(Globals.ThisAddIn.Application.ActiveSheet, Excel.Worksheet)
+        Dim objSh As Excel.Worksheet = Globals.ThisAddIn.Application.ActiveSheet
         pShowMessageLabel(Me, lblMessage, True, "設定中です...", MessageFlagTemp.eProcess)
         pRetVal = pExlSheetHeaderFooterString(objSh, infInp, "")
         '
@@ -338,7 +338,7 @@ Exit_lbl:
         End If
         pRetVal = pGetSaveSettingFileLogo(eGetSave.eSave, infInp.strFileLogo)
         '
-        Dim objSh As Excel.Worksheet = CType(Globals.ThisAddIn.Application.ActiveSheet, Excel.Worksheet)
+        Dim objSh As Excel.Worksheet = Globals.ThisAddIn.Application.ActiveSheet
         pShowMessageLabel(Me, lblMessage, True, "設定中です...", MessageFlagTemp.eProcess)
         pRetVal = ExlSheetAllHeaderFooterString(infInp)
         '
@@ -432,7 +432,6 @@ Exit_lbl:
         '(o) counter      :なし
         '------------------------------------------------------------------------------------------------------------------------
         Dim strFile As String = txtFileLogo.Text.Trim
-        Dim OpenPath As String = ""
         '
         pRetVal = pChk_File(strFile)
         If pRetVal = eRetCode.failed Then
@@ -909,12 +908,12 @@ Exit_lbl:
         ' 設定の取得
         pRetVal = pGetSaveSettingLayout(eGetSave.eGet, infPs)
         '
-        rInp.sgnHeader = CSng(pIn2Number(txtHeader.Text))
-        rInp.sgnTop = CSng(pIn2Number(txtTop.Text))
-        rInp.sgnUnder = CSng(pIn2Number(txtUnder.Text))
-        rInp.sgnFooter = CSng(pIn2Number(txtFooter.Text))
-        rInp.sgnRight = CSng(pIn2Number(txtRight.Text))
-        rInp.sgnLeft = CSng(pIn2Number(txtLeft.Text))
+        rInp.sgnHeader = pIn2Number(txtHeader.Text)
+        rInp.sgnTop = pIn2Number(txtTop.Text)
+        rInp.sgnUnder = pIn2Number(txtUnder.Text)
+        rInp.sgnFooter = pIn2Number(txtFooter.Text)
+        rInp.sgnRight = pIn2Number(txtRight.Text)
+        rInp.sgnLeft = pIn2Number(txtLeft.Text)
         rInp.bolPaperA4 = chkPaperA4.Checked
         rInp.bolChange = False
         rInp.strTopL = pIn2String(cmbTopL.Text, False, "", False)
@@ -925,7 +924,7 @@ Exit_lbl:
         rInp.strLowR = pIn2String(cmbLowR.Text, False, "", False)
         rInp.strPageFormat = pIn2String(cmbPageFormat.Text, False, "", False)
         rInp.strFileLogo = pIn2String(txtFileLogo.Text.Trim, False, "", False)
-        rInp.intLogoPar = CInt(pIn2Number(cmbLogoPar.Text.Trim))
+        rInp.intLogoPar = pIn2Number(cmbLogoPar.Text.Trim)
         '
         Try
             If bolChkSpace = True Then
@@ -1178,7 +1177,6 @@ Exit_lbl2:
         Dim rRet As eRetCode = eRetCode.failed
         Dim objApp As Excel.Application = Globals.ThisAddIn.Application
         Dim objWb As Excel.Workbook = Globals.ThisAddIn.Application.ActiveWorkbook
-        Dim strMes As String = ""
         '
         lblMessageStatus.Visible = True
         Application.DoEvents()
@@ -1212,7 +1210,6 @@ Exit_lbl2:
         Dim strFile As String = ""
         Dim strLine As String = ""      ' 読込データ
         Dim intCnt As Integer = 0       ' 読込バイト数
-        Dim dblLength As Double = 0D    ' 読込バイト数全体
         Dim strErr As String = ""
         '
         strFile = pAdd_PathFile(strSettingFolder, Name & "_History.ini")
@@ -1342,7 +1339,7 @@ Exit_lbl2:
         Dim strMsg As String = ""
         Dim objApp As Excel.Application = Globals.ThisAddIn.Application
         Dim objWb As Excel.Workbook = Globals.ThisAddIn.Application.ActiveWorkbook
-        Dim objSt As Excel.Worksheet = CType(Globals.ThisAddIn.Application.ActiveSheet, Excel.Worksheet)
+        Dim objSt As Excel.Worksheet = Globals.ThisAddIn.Application.ActiveSheet
         Dim objSh As Excel.Worksheet = Nothing
         Dim strLine As String = ""
         Dim intCnt As Integer = 0
@@ -1358,7 +1355,7 @@ Exit_lbl2:
         ' The window caption and active sheet are taken before the loop and restored after it,
         ' together with ScreenUpdating. Those lines sit after the Try, so they run whether the
         ' loop finishes, stops at a failed sheet or throws.
-        strLine = CStr(objApp.ActiveWindow.Caption)
+        strLine = objApp.ActiveWindow.Caption
         Application.DoEvents()
         '
         Try

@@ -301,7 +301,6 @@ exit_ExlLoadSheetList:
         Dim strMsg As String = ""
         Dim objGraphics As Graphics
 
-        Dim lngHeaderHeight As Integer = 10
         Dim objColStyle As DataGridViewCellStyle = Nothing
         Dim rwc As Integer = 0
 
@@ -550,7 +549,6 @@ exit_GetGridRows:
     Private Function SaveGridRows() As basComm.eRetCode
         Dim retc As basComm.eRetCode = basComm.eRetCode.failed
         Dim strMsg As String = ""
-        Dim w As Integer = 0
         Dim rwc As Integer = 0
         Dim strw As String = ""
         Dim strFullFile As String = pGetFileFull2LoadSheetSetting()     ' Benry設定.tsv  

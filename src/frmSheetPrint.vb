@@ -153,7 +153,7 @@ Public Class frmSheetPrint
         Try
             ' The window caption shows which sheet is printing and is put back to this value once
             ' the loop ends.
-            strTitle = CStr(objApp.ActiveWindow.Caption)
+            strTitle = objApp.ActiveWindow.Caption
             'シート数分ループ
             For intRow = 0 To lstSheet.Items.Count - 1
                 If Not lstSheet.GetItemChecked(intRow) Then
@@ -161,7 +161,7 @@ Public Class frmSheetPrint
                 End If
                 ' The list holds sheet names, so each sheet is looked up by the name it had when
                 ' the form loaded.
-                objSheet = CType(objBook.Sheets(lstSheet.Items(intRow).ToString()), Excel.Worksheet)
+                objSheet = objBook.Sheets(lstSheet.Items(intRow).ToString())
 
                 objApp.ActiveWindow.Caption = "Print Sheet [ " & objSheet.Name & " ]"
                 ' A sheet that fails to print is recorded and the loop goes on to the next checked
@@ -220,7 +220,7 @@ Public Class frmSheetPrint
         pEnabledCommandBoutton(Me, False, False, True)
 
         Try
-            strTitle = CStr(objApp.ActiveWindow.Caption)
+            strTitle = objApp.ActiveWindow.Caption
 
             'シート数分ループ
             For intRow = 0 To lstSheet.Items.Count - 1
@@ -230,7 +230,7 @@ Public Class frmSheetPrint
 
                 intSheetSelectNameRow += 1
                 ReDim Preserve strSheetSelectNameRow(intSheetSelectNameRow)
-                strSheetSelectNameRow(intSheetSelectNameRow) = CStr(lstSheet.Items(intRow))
+                strSheetSelectNameRow(intSheetSelectNameRow) = lstSheet.Items(intRow)
 
             Next
             ' Passing the array of checked names selects them as one sheet group, so one PrintOut
