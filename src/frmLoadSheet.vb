@@ -16,7 +16,7 @@ Public Class frmLoadSheet
     Dim mbolGridEventsIni As Boolean = False
     ''' <summary>
     ''' These indexes must match the order in which GridIni adds the columns. ChkForm walks from
-    ''' COL_会社名 up to 4, so the three cell-name columns must stay last, at 2 to 4.
+    ''' COL_会社名 up to COL_作成日, so the three cell-name columns must stay last, at 2 to 4.
     ''' </summary>
     Const COL_No As Integer = 0
     Const COL_SHEET_NAME As Integer = 1
@@ -211,7 +211,7 @@ Exit_cmdSave_Click:
                         End If
                     End If
                     colc += 1
-                Loop Until colc > 4
+                Loop Until colc > COL_作成日
             Next
 
         Catch ex As Exception
@@ -395,8 +395,8 @@ exit_ExlLoadSheetList:
             End Select
 
         Next
-        ' Column 1 is the sheet name. Freezing it also freezes the NO column to its left.
-        objGrid.Columns(1).Frozen = True           ' シート名列
+        ' Freezing the sheet name column also freezes the NO column to its left.
+        objGrid.Columns(COL_SHEET_NAME).Frozen = True           ' シート名列
         Call pControlRedrawOn(objGrid)
 
         ' グリッドのイベント抑止解除（無限ループ防止）
