@@ -747,11 +747,10 @@ Module basBenry
         Dim objG As Excel.Graphic = Nothing
         Dim strFont As String = piSt.strFontName
         Dim strFontW As String = piSt.strFontBold
-        Dim intH As Single = 0.0
-        Dim intF As Single = 0.0
-        ' "/" is floating division, so a stored 50 gives 0.5 and 100 gives 1.0. The value is a
-        ' Single despite the int prefix.
-        Dim intLogoPar As Single = infInp.intLogoPar / 100
+        Dim sgnH As Single = 0.0
+        Dim sgnF As Single = 0.0
+        ' "/" is floating division, so a stored 50 gives 0.5 and 100 gives 1.0.
+        Dim sgnLogoPar As Single = infInp.intLogoPar / 100
         ' An empty font name or style falls back to a default, so the font code is never written
         ' with a blank part.
         If strFont.Length = 0 Then
@@ -761,8 +760,8 @@ Module basBenry
             strFontW = "標準"
         End If
         ' A 0% logo would collapse the picture, so it is treated as 100%.
-        If intLogoPar = 0 Then
-            intLogoPar = 1
+        If sgnLogoPar = 0 Then
+            sgnLogoPar = 1
         End If
         ' This becomes Excel's font code, e.g. &"ＭＳ Ｐゴシック,標準" placed before the text in each
         ' section.
@@ -778,10 +777,10 @@ Module basBenry
                 ' The gap between header margin and top margin, in points, is the room a header
                 ' picture may take. Example: TopMargin 56.7 and HeaderMargin 22.7 give 34. The
                 ' sign flip keeps it positive whichever margin is larger.
-                intH = .HeaderMargin - .TopMargin
-                If intH <= 0.0 Then intH = intH * -1
-                intF = .FooterMargin - .BottomMargin
-                If intF <= 0.0 Then intF = intF * -1
+                sgnH = .HeaderMargin - .TopMargin
+                If sgnH <= 0.0 Then sgnH = sgnH * -1
+                sgnF = .FooterMargin - .BottomMargin
+                If sgnF <= 0.0 Then sgnF = sgnF * -1
                 '  上	 .LeftHeader		.CenterHeader	.RightHeader
                 '  下	 .LeftFooter		.CenterFooter	.RightFooter
                 If rPs.strTopL.Length = 0 Then
@@ -794,12 +793,12 @@ Module basBenry
                     .LeftHeader = "&G" ' 図の名前を入れる。 NAME: &G
                     ' A factor below 1 shrinks the picture, e.g. 40 points at 50% becomes 20. At
                     ' 100% or above the picture is never enlarged. Its height is only capped to
-                    ' the gap intH.
-                    If intLogoPar < 1.0 Then
-                        objG.Height = objG.Height * intLogoPar
+                    ' the gap sgnH.
+                    If sgnLogoPar < 1.0 Then
+                        objG.Height = objG.Height * sgnLogoPar
                     Else
-                        If intH < objG.Height Then
-                            objG.Height = intH
+                        If sgnH < objG.Height Then
+                            objG.Height = sgnH
                         End If
                     End If
                 Else
@@ -812,11 +811,11 @@ Module basBenry
                     objG.Filename = infInp.strFileLogo
                     objG.CropRight = 0
                     .CenterHeader = "&G" ' 図の名前を入れる。 NAME: &G
-                    If intLogoPar < 1.0 Then
-                        objG.Height = objG.Height * intLogoPar
+                    If sgnLogoPar < 1.0 Then
+                        objG.Height = objG.Height * sgnLogoPar
                     Else
-                        If intH < objG.Height Then
-                            objG.Height = intH
+                        If sgnH < objG.Height Then
+                            objG.Height = sgnH
                         End If
                     End If
                 Else
@@ -828,11 +827,11 @@ Module basBenry
                     objG = objSh.PageSetup.RightHeaderPicture
                     objG.Filename = infInp.strFileLogo
                     .RightHeader = "&G" ' 図の名前を入れる。 NAME: &G
-                    If intLogoPar < 1.0 Then
-                        objG.Height = objG.Height * intLogoPar
+                    If sgnLogoPar < 1.0 Then
+                        objG.Height = objG.Height * sgnLogoPar
                     Else
-                        If intH < objG.Height Then
-                            objG.Height = intH
+                        If sgnH < objG.Height Then
+                            objG.Height = sgnH
                         End If
                     End If
                 Else
@@ -844,11 +843,11 @@ Module basBenry
                     objG = objSh.PageSetup.LeftFooterPicture
                     objG.Filename = infInp.strFileLogo
                     .LeftFooter = "&G" ' 図の名前を入れる。 NAME: &G
-                    If intLogoPar < 1.0 Then
-                        objG.Height = objG.Height * intLogoPar
+                    If sgnLogoPar < 1.0 Then
+                        objG.Height = objG.Height * sgnLogoPar
                     Else
-                        If intH < objG.Height Then
-                            objG.Height = intH
+                        If sgnH < objG.Height Then
+                            objG.Height = sgnH
                         End If
                     End If
                 Else
@@ -860,11 +859,11 @@ Module basBenry
                     objG = objSh.PageSetup.CenterFooterPicture
                     objG.Filename = infInp.strFileLogo
                     .CenterFooter = "&G" ' 図の名前を入れる。 NAME: &G
-                    If intLogoPar < 1.0 Then
-                        objG.Height = objG.Height * intLogoPar
+                    If sgnLogoPar < 1.0 Then
+                        objG.Height = objG.Height * sgnLogoPar
                     Else
-                        If intH < objG.Height Then
-                            objG.Height = intH
+                        If sgnH < objG.Height Then
+                            objG.Height = sgnH
                         End If
                     End If
                 Else
@@ -876,11 +875,11 @@ Module basBenry
                     objG = objSh.PageSetup.RightFooterPicture
                     objG.Filename = infInp.strFileLogo
                     .RightFooter = "&G" ' 図の名前を入れる。 NAME: &G
-                    If intLogoPar < 1.0 Then
-                        objG.Height = objG.Height * intLogoPar
+                    If sgnLogoPar < 1.0 Then
+                        objG.Height = objG.Height * sgnLogoPar
                     Else
-                        If intH < objG.Height Then
-                            objG.Height = intH
+                        If sgnH < objG.Height Then
+                            objG.Height = sgnH
                         End If
                     End If
                 Else

@@ -82,11 +82,11 @@ Public Class frmCopyShapes
 
     Private Sub ExlShapesList()
         Dim strMsg As String = ""
-        Dim soapXl As Excel.Application = New Excel.Application()
-        Dim soapWK As Excel.Workbook = Nothing
-        Dim soapWS As Excel.Worksheet = Nothing
-        Dim soapWSShapes As Excel.Worksheet = Nothing
-        Dim soapPic As Excel.Shape = Nothing
+        Dim objExl As Excel.Application = New Excel.Application()
+        Dim objWb As Excel.Workbook = Nothing
+        Dim objSh As Excel.Worksheet = Nothing
+        Dim objShZu As Excel.Worksheet = Nothing
+        Dim shp As Excel.Shape = Nothing
 
         Dim strFileExcel As String = piSt.strFileTemplate
         Dim strSheetShape As String = txtSheet.Text.Trim
@@ -104,14 +104,14 @@ Public Class frmCopyShapes
                 Exit Sub
             End If
 
-            soapXl.Workbooks.Open(strFileExcel)
+            objExl.Workbooks.Open(strFileExcel)
             ' The new Application has no other workbook, so the active one is the file just
             ' opened.
-            soapWK = soapXl.ActiveWorkbook
-            For Each soapWS In soapWK.Sheets
-                If soapWS.Name = strSheetShape Then
+            objWb = objExl.ActiveWorkbook
+            For Each objSh In objWb.Sheets
+                If objSh.Name = strSheetShape Then
                     bolFind = True
-                    soapWSShapes = soapWS
+                    objShZu = objSh
                     Exit For
                 End If
             Next
@@ -122,11 +122,11 @@ Public Class frmCopyShapes
                 strMsg &= vbCrLf & "「図形」シートが存在しません."
                 MessageBox.Show(Me, strMsg, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Else
-                For Each soapPic In soapWSShapes.Shapes
-                    lstShapes.Items.Add(soapPic.Name)
+                For Each shp In objShZu.Shapes
+                    lstShapes.Items.Add(shp.Name)
                 Next
             End If
-            soapWK.Close()
+            objWb.Close()
         Catch ex As Exception
             strMsg = "ExlShapesList.でエラーがありました."
             strMsg &= vbCrLf & " " & ex.Message
@@ -136,7 +136,7 @@ Public Class frmCopyShapes
                 ' Quit sits in Finally so the Excel instance ends on every path, including the
                 ' Exit Sub after a missing file. Errors of Quit are swallowed. A failure mid-loop
                 ' leaves a partial list, after its message.
-                soapXl.Quit()
+                objExl.Quit()
             Catch ex As Exception
             End Try
         End Try

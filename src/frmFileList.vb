@@ -597,7 +597,7 @@ ExitSub:
         Dim intPostNo As Integer = 0
         Dim strItemName As String
         Dim strValue As String = ""
-        Dim snumValue As Double = 0.0#
+        Dim dblValue As Double = 0.0#
         Dim strMsg As String = ""
 
         Dim bolValue As Boolean
@@ -651,7 +651,7 @@ ExitSub:
                             Else
                                 bolValue = False
                             End If
-                            snumValue = pIn2Number(strValue)
+                            dblValue = pIn2Number(strValue)
 
                             '****************************************
                             '**  項目毎の処理
@@ -679,7 +679,7 @@ ExitSub:
                                 Case "FILE_COUNT:"
                                     ' The count is shown with thousands separators, e.g. 1234
                                     ' becomes " 1,234".
-                                    txtFileCount.Text = " " & snumValue.ToString("#,0")
+                                    txtFileCount.Text = " " & dblValue.ToString("#,0")
 
                             End Select
                         End If

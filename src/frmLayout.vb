@@ -689,7 +689,7 @@ Exit_lbl:
         '
     End Sub
 
-    Private Sub txtFileTemplate_DragDrop(sender As Object, e As DragEventArgs) Handles txtFileLogo.DragDrop
+    Private Sub txtFileLogo_DragDrop(sender As Object, e As DragEventArgs) Handles txtFileLogo.DragDrop
         Dim strMsg As String = ""
 
         Dim Attributes As FileAttributes = System.IO.File.GetAttributes("C:\")
@@ -727,7 +727,7 @@ Exit_lbl:
         txtFileLogo.Focus()
     End Sub
 
-    Private Sub txtFileTemplate_DragEnter(sender As Object, e As DragEventArgs) Handles txtFileLogo.DragEnter
+    Private Sub txtFileLogo_DragEnter(sender As Object, e As DragEventArgs) Handles txtFileLogo.DragEnter
         ' Only files and folders are accepted: the drop reads the FileDrop data.
         e.Effect = If(e.Data.GetDataPresent(DataFormats.FileDrop), DragDropEffects.Copy, DragDropEffects.None)
     End Sub

@@ -183,8 +183,8 @@ Exit_cmdSave_Click:
         Dim strWk As String = ""
         Dim strFirst As String = ""
         Dim strMsg As String = ""
-        Dim bolweke As Boolean = False
-        Dim lngEnd As Integer = 0
+        Dim bolAlphabet As Boolean = False
+        Dim intErrCnt As Integer = 0
 
         Try
 
@@ -203,10 +203,10 @@ Exit_cmdSave_Click:
                     Else
                         strFirst = strWk.Substring(0, 1)
                         ' 1文字目　アルファベット かどうか
-                        bolweke = pChkAlphabet(strFirst)
-                        If bolweke = True Then
+                        bolAlphabet = pChkAlphabet(strFirst)
+                        If bolAlphabet = True Then
                         Else
-                            lngEnd += 1
+                            intErrCnt += 1
                             objGrid.Item(colc, rwc).Style.BackColor = lblErrCell.BackColor
                         End If
                     End If
@@ -224,7 +224,7 @@ Exit_cmdSave_Click:
 
         ' After an exception, the Catch has already shown a message, so the count message is not
         ' shown as well.
-        If lngEnd = 0 Then
+        If intErrCnt = 0 Then
         ElseIf retc = basComm.eRetCode.failed Then
         Else
             strMsg = "セル名の入力が正しくありません."

@@ -141,7 +141,7 @@ Public Class frmSheetPrint
         Dim intRow As Integer = 0
 
         Dim strSheetErrorNameAll() As String = Nothing
-        Dim strSheetErrorRowAll As Integer = -1
+        Dim intSheetErrorRowAll As Integer = -1
 
         Dim strTitle As String = ""
 
@@ -172,19 +172,19 @@ Public Class frmSheetPrint
                 Catch ex As Exception
                     ' The counter starts at -1, so -1 afterwards means every sheet printed, and
                     ' each failure grows the array by one.
-                    strSheetErrorRowAll += 1
-                    ReDim Preserve strSheetErrorNameAll(strSheetErrorRowAll)
-                    strSheetErrorNameAll(strSheetErrorRowAll) = objSheet.Name & "印刷エラー." & ex.Message
+                    intSheetErrorRowAll += 1
+                    ReDim Preserve strSheetErrorNameAll(intSheetErrorRowAll)
+                    strSheetErrorNameAll(intSheetErrorRowAll) = objSheet.Name & "印刷エラー." & ex.Message
                 End Try
             Next
             objApp.ActiveWindow.Caption = strTitle
         Catch ex As Exception
-            strSheetErrorRowAll += 1
-            ReDim Preserve strSheetErrorNameAll(strSheetErrorRowAll)
-            strSheetErrorNameAll(strSheetErrorRowAll) = "印刷エラー." & ex.Message
+            intSheetErrorRowAll += 1
+            ReDim Preserve strSheetErrorNameAll(intSheetErrorRowAll)
+            strSheetErrorNameAll(intSheetErrorRowAll) = "印刷エラー." & ex.Message
         End Try
 
-        If strSheetErrorRowAll = -1 Then
+        If intSheetErrorRowAll = -1 Then
         Else
             MessageBox.Show(Me, String.Join(vbCrLf, strSheetErrorNameAll), "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End If
@@ -209,7 +209,7 @@ Public Class frmSheetPrint
         Dim intSheetSelectNameRow As Integer = -1
 
         Dim strSheetErrorNameAll() As String = Nothing
-        Dim strSheetErrorRowAll As Integer = -1
+        Dim intSheetErrorRowAll As Integer = -1
 
         Dim strTitle As String = ""
 
@@ -244,12 +244,12 @@ Public Class frmSheetPrint
             objApp.ActiveWindow.Caption = strTitle
 
         Catch ex As Exception
-            strSheetErrorRowAll += 1
-            ReDim Preserve strSheetErrorNameAll(strSheetErrorRowAll)
-            strSheetErrorNameAll(strSheetErrorRowAll) = "印刷エラー." & ex.Message
+            intSheetErrorRowAll += 1
+            ReDim Preserve strSheetErrorNameAll(intSheetErrorRowAll)
+            strSheetErrorNameAll(intSheetErrorRowAll) = "印刷エラー." & ex.Message
         End Try
 
-        If strSheetErrorRowAll = -1 Then
+        If intSheetErrorRowAll = -1 Then
         Else
             MessageBox.Show(Me, String.Join(vbCrLf, strSheetErrorNameAll), "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End If
