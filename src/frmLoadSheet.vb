@@ -141,7 +141,7 @@ Public Class frmLoadSheet
     End Sub
 
     Private Sub cmdSave_Click(sender As Object, e As EventArgs) Handles cmdSave.Click
-        ' 一覧内容を Benry設定.tsv  に保存
+        ' 一覧内容を LoadSheetSetting.ini に保存
         If mbolEvents = True Then Exit Sub
 
         mbolEvents = True
@@ -157,7 +157,7 @@ Public Class frmLoadSheet
 
         Call basCommForm.pShowMessageLabel(Me, lblMessage, True, "保存中です...", MessageFlagTemp.eProcess)
 
-        ' 一覧内容を Benry設定.tsvファイル に保存
+        ' 一覧内容を LoadSheetSetting.iniファイル に保存
         pRetVal = SaveGridRows()
 
 ' Both the saved path and the rejected path arrive here.
@@ -439,7 +439,7 @@ exit_ExlLoadSheetList:
                 pinfR(rwc).bolSetCell = False
             Next
 
-            pRetVal = GetGridRows(pinfR)        ' Benry設定.tsvファイル内容をセットする
+            pRetVal = GetGridRows(pinfR)        ' LoadSheetSetting.iniファイル内容をセットする
             retc = basComm.eRetCode.ok
 
         Catch ex As Exception
@@ -461,7 +461,7 @@ exit_ExlLoadSheetList:
         Dim strMsg As String = ""
 
 
-        Dim strFullFile As String = pGetFileFull2LoadSheetSetting()     ' Benry設定.tsv  
+        Dim strFullFile As String = pGetFileFull2LoadSheetSetting()     ' LoadSheetSetting.ini
         Dim srStream As System.IO.StreamReader = Nothing
         Dim strRec As String = ""
         Dim strw() As String = Nothing
@@ -551,7 +551,7 @@ exit_GetGridRows:
         Dim strMsg As String = ""
         Dim rwc As Integer = 0
         Dim strw As String = ""
-        Dim strFullFile As String = pGetFileFull2LoadSheetSetting()     ' Benry設定.tsv  
+        Dim strFullFile As String = pGetFileFull2LoadSheetSetting()     ' LoadSheetSetting.ini
         Dim swStream As System.IO.StreamWriter = Nothing
         Dim strCells() As String = Nothing
 
