@@ -4,18 +4,18 @@ Public Class frmCopyShapes
     Private mbolShown As Boolean = False
     Private mbolEvents As Boolean = False
 
-    Private Sub frmCopyPIC_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub frmCopyShapes_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         ' Uses the same arguments as the read at Load, so keep the two calls in step.
         pGetSaveFormSetting(eGetSave.eSave, Me, False, False, True, False, False, False, False, False)
     End Sub
 
-    Private Sub frmCopyPIC_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub frmCopyShapes_Load(sender As Object, e As EventArgs) Handles Me.Load
         pGetSaveFormSetting(eGetSave.eGet, Me, False, False, True, False, False, False, False, False)
         txtFileExcel.Text = piSt.strFileTemplate
         lblMessage.Visible = False
     End Sub
 
-    Private Sub frmCopyPIC_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+    Private Sub frmCopyShapes_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         If mbolEvents Then
         Else
             mbolShown = True

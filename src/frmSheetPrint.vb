@@ -10,14 +10,14 @@ Public Class frmSheetPrint
 #End Region
 
 
-    Private Sub frmSheetPrintvb_FormClosing(sender As Object, e As FormClosingEventArgs) _
+    Private Sub frmSheetPrint_FormClosing(sender As Object, e As FormClosingEventArgs) _
         Handles Me.FormClosing
         ' These flags match the ones used on Load, so the settings that are saved are the ones
         ' restored.
         pGetSaveFormSetting(eGetSave.eSave, Me, False, False, True, False, False, False, False, False)
     End Sub
 
-    Private Sub frmSheetPrintvb_Load(sender As Object, e As EventArgs) _
+    Private Sub frmSheetPrint_Load(sender As Object, e As EventArgs) _
         Handles MyBase.Load
 
         pGetSaveFormSetting(eGetSave.eGet, Me, False, False, True, False, False, False, False, False)
