@@ -116,10 +116,10 @@ Public Class frmLayout
 
     Private Sub frmLayout_KeyDown(sender As Object, e As KeyEventArgs) Handles MyBase.KeyDown
         ' エンターキーを押されているなら
-        Dim bolShift As Boolean = Not (e.Modifiers = Keys.Shift)
+        Dim bolForward As Boolean = Not (e.Modifiers = Keys.Shift)
         ' Tabキーとみなして動作する
         If e.KeyCode = Keys.Enter Then
-            Me.SelectNextControl(Me.ActiveControl, bolShift, True, True, True)
+            Me.SelectNextControl(Me.ActiveControl, bolForward, True, True, True)
             e.Handled = True
         End If
     End Sub
@@ -495,8 +495,7 @@ EXIT_lbl:
             GoTo Exit_lbl
         End If
         Try
-            Dim intDel As Integer = lstHis.SelectedIndex
-            lstHis.Items.RemoveAt(intDel)
+            lstHis.Items.RemoveAt(lstHis.SelectedIndex)
         Catch ex As Exception
             '
         End Try

@@ -151,7 +151,7 @@ Public Class frmSetting
             strMsg = "書式ファイルが存在しません."
             MessageBox.Show(Me, strMsg, "確認", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         Else
-            basFile.pOpenExplorer((strRef))
+            basFile.pOpenExplorer(strRef)
         End If
 
     End Sub
